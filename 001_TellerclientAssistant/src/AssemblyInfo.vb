@@ -1,0 +1,7 @@
+Imports System.Reflection
+
+' General Information about an assembly is controlled through the following 
+' set of attributes. Change these attribute values to modify the information
+' associated with an assembly.
+
+<Assembly: AssemblyVersion("1.0.0.0")>
