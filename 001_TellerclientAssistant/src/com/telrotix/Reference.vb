@@ -312,4 +312,15 @@ Namespace com.telrotix
             End Get
         End Property
     End Class
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub FotoTokInstallCompletedEventHandler(ByVal sender As Object, ByVal e As FotoTokInstallCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub FotoTokUpdatesCompletedEventHandler(ByVal sender As Object, ByVal e As FotoTokUpdatesCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub VNCToolDataCompletedEventHandler(ByVal sender As Object, ByVal e As VNCToolDataCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetServerIPCompletedEventHandler(ByVal sender As Object, ByVal e As GetServerIPCompletedEventArgs)
 End Namespace
