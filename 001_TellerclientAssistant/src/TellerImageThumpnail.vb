@@ -148,4 +148,13 @@ Public Class TellerImageThumpnail
         ' Passes the new name first and Lastimagename second.
         RaiseEvent AddImages(TextBox1.Text, Configuration.Lastimagename)
     End Sub
+    ''' <summary>
+    ''' A double-click on the name opens the rename box over it; leaving the box renames.
+    ''' </summary>
+    Private Sub imagename1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imagename1.DoubleClick
+        TextBox1.Text = imagename1.Text
+        TextBox1.Visible = True
+        TextBox1.BringToFront()
+        TextBox1.Focus()
+    End Sub
 End Class

@@ -49,6 +49,7 @@ Namespace Telrotix
             ' Replaces the previous set as a whole. A Nothing result leaves the processor with no
             ' contact list.
             BuddyDataset = ConvertBuddysetToDataset(Buddyset)
+            LoadAllCompaniesToCollection()
             Return BuddyDataset
         End Function
         Public Function updatemasterSet(ByVal masterset As MasterDetails) As System.Data.DataSet

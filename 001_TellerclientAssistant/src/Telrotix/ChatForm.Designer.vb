@@ -9,6 +9,11 @@ Partial Class ChatForm
 	Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
 	Friend WithEvents BlinkWindowTimer As System.Windows.Forms.Timer
 	Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
+	Friend WithEvents chatFormToolBar As System.Windows.Forms.ToolBar
+	Friend WithEvents ToolBarButton2 As System.Windows.Forms.ToolBarButton
+	Friend WithEvents ToolBarButton3 As System.Windows.Forms.ToolBarButton
+	Friend WithEvents ToolBarButton4 As System.Windows.Forms.ToolBarButton
+	Friend WithEvents ToolBarButton5 As System.Windows.Forms.ToolBarButton
 	Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
 	Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
 	Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
@@ -30,6 +35,11 @@ Partial Class ChatForm
 		Me.Panel1 = New System.Windows.Forms.Panel
 		Me.BlinkWindowTimer = New System.Windows.Forms.Timer(Me.components)
 		Me.ToolBarButton1 = New System.Windows.Forms.ToolBarButton
+		Me.chatFormToolBar = New System.Windows.Forms.ToolBar
+		Me.ToolBarButton2 = New System.Windows.Forms.ToolBarButton
+		Me.ToolBarButton3 = New System.Windows.Forms.ToolBarButton
+		Me.ToolBarButton4 = New System.Windows.Forms.ToolBarButton
+		Me.ToolBarButton5 = New System.Windows.Forms.ToolBarButton
 		Me.PictureBox1 = New System.Windows.Forms.PictureBox
 		Me.PictureBox2 = New System.Windows.Forms.PictureBox
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
@@ -90,6 +100,23 @@ Partial Class ChatForm
 		resources.ApplyResources(Me.ToolBarButton1, "ToolBarButton1")
 		Me.ToolBarButton1.Name = "ToolBarButton1"
 		'
+		'chatFormToolBar: the buttons act by image index (0 file transfer, 3 stop bell,
+		'4 remote desktop, 5 disconnect, 6 connect)
+		'
+		Me.chatFormToolBar.Appearance = System.Windows.Forms.ToolBarAppearance.Flat
+		Me.chatFormToolBar.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.ToolBarButton1, Me.ToolBarButton2, Me.ToolBarButton3, Me.ToolBarButton4, Me.ToolBarButton5})
+		Me.chatFormToolBar.ImageList = Me.ImageList1
+		Me.chatFormToolBar.Name = "chatFormToolBar"
+		Me.chatFormToolBar.ShowToolTips = True
+		Me.ToolBarButton2.ImageIndex = 3
+		Me.ToolBarButton2.ToolTipText = "Stop Bell"
+		Me.ToolBarButton3.ImageIndex = 4
+		Me.ToolBarButton3.ToolTipText = "Remote Desktop"
+		Me.ToolBarButton4.ImageIndex = 5
+		Me.ToolBarButton4.ToolTipText = "Disconnect Remote Desktop"
+		Me.ToolBarButton5.ImageIndex = 6
+		Me.ToolBarButton5.ToolTipText = "Connect Remote Desktop"
+		'
 		'PictureBox1
 		'
 		resources.ApplyResources(Me.PictureBox1, "PictureBox1")
@@ -121,6 +148,7 @@ Partial Class ChatForm
 		resources.ApplyResources(Me, "$this")
 		Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(168, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(235, Byte), Integer))
 		Me.BackgroundImage = My.Resources.Resources.chat_window
+		Me.Controls.Add(Me.chatFormToolBar)
 		Me.Controls.Add(Me.PictureBox2)
 		Me.Controls.Add(Me.PictureBox1)
 		Me.Controls.Add(Me.webBrowser)

@@ -19,6 +19,32 @@ Public Class ChatForm
 
     End Sub
 
+    ''' <summary>
+    ''' A chat window for one contact, opened by the main form.
+    ''' </summary>
+    Public Sub New(ByVal senderID As String, ByVal frmMain As MainForm1, ByVal convType As general.ConvType)
+        MyBase.New()
+        InitializeComponent()
+        Me.senderID = senderID
+        Me.SenderUniqueID = senderID
+        Me.frmMain = frmMain
+        Me.chatConvType = convType
+        Me.loginID = general.getSelfLoginID()
+        Me.Text = senderID
+        isOnline = True
+        audioAlertDisabled = True
+        originalTextColor = txtMessageInput.BackColor
+        AddHandler Me.Closing, AddressOf ChatFormClosing
+        AddHandler Me.LostFocus, AddressOf ChatForm_LostFocus
+        AddHandler Me.Resize, AddressOf ChatForm_Resize
+        AddHandler chatFormToolBar.ButtonClick, AddressOf chatFormToolBar_ButtonClick
+        txtMessageOutput.ContextMenu = New ContextMenu(New MenuItem() {New MenuItem("Select All", AddressOf SelectAllMenuItemClick), New MenuItem("Copy", AddressOf CopyMenuItemClick)})
+        bannerDisplayObj = New BannerDisplayer(Me)
+        bannerThread = New Threading.Thread(AddressOf bannerDisplayObj.Start)
+        bannerThread.IsBackground = True
+        bannerThread.Start()
+    End Sub
+
 #End Region
 
     ''' <summary>
@@ -320,7 +346,7 @@ Public Class ChatForm
 
     Public Sub AppendMessage(ByVal msgObject As TellerChatLibrary.chatlibrary.ServerMessageObject, ByVal fromSelf As Boolean)
         If (audioAlertDisabled And chkEnableAlarm.Checked) Then
-
+            PlayAlertInNewThread()
         End If
         AppendMessage(CStr(msgObject.getSenderID), CStr(msgObject.getMessage), fromSelf)
 
