@@ -44,6 +44,7 @@ fi
 cp -r "$CLIENT_OUT/." "run/$NAME/"
 cd "run/$NAME"
 export PATH="$ROOT/stubs/explorer:$PATH" MONO_IOMAP=all
+grep -qs "^ *[0-9]" /proc/asound/cards || export ALSA_CONFIG_PATH="/usr/share/alsa/alsa.conf:$ROOT/stubs/alsa/null.conf"
 if [ -z "$DISPLAY" ]; then
   exec xvfb-run -a mono Teller_clientAssistant.exe
 fi

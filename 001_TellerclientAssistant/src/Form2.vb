@@ -205,7 +205,7 @@ Public Class Form2
 
                     ' An empty parameter set, so each encoder writes with its own default
                     ' settings.
-                    ep = New EncoderParameters()
+                    ep = New EncoderParameters(0)
 
                     Dim dirPath As String = showimagepath
                     Dim imageFileName = imagenames(i).ToString()
@@ -286,9 +286,9 @@ Public Class Form2
                             End If
                         Next
 
-                        ep = New EncoderParameters()
+                        ep = New EncoderParameters(0)
                         Try
-                            Dim img As Image = Image.FromFile(Configuration.orgselectedarr(index))
+                            Dim img As Image = Image.FromFile(Path.GetFullPath(Configuration.orgselectedarr(index)))
                             Dim value As Integer = Math.Round(img.VerticalResolution)
                             If (Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup"))) Then
                                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
@@ -298,7 +298,7 @@ Public Class Form2
                             ' queued for upload.
                             If (Not (System.IO.File.Exists(filename))) Then
                                 Dim img2 As Image = img.Clone
-                                img2.Save(filename, ici, ep)
+                                img2.Save(Path.GetFullPath(filename), ici, ep)
                                 img2.Dispose()
                             End If
                             photosforftp.Add(filename)
@@ -314,7 +314,7 @@ Public Class Form2
                             End If
                             filename = Application.StartupPath & "\Reduceup\" & System.IO.Path.GetFileNameWithoutExtension(Configuration.orgselectedarr(index)) & "_" & value & "comp" & System.IO.Path.GetExtension(Configuration.orgselectedarr(index))
                             If (Not (System.IO.File.Exists(filename))) Then
-                                original.Save(filename, ici, ep)
+                                original.Save(Path.GetFullPath(filename), ici, ep)
                             End If
                             original.Dispose()
                             mybitmap1.Dispose()
@@ -550,7 +550,57 @@ Public Class Form2
     End Sub
 
 
+    ''' <summary>
+    ''' Sends the photos picked in the upload window's thumbnails (Configuration.orgselectedarr).
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        CallAfterServerResponse()
+    End Sub
+
+    ''' <summary>
+    ''' As in FormUpload: upfolder is fixed first (there is no caption here, so it is FormUpload's
+    ''' default for an empty one), then compressed runs on compressdrive and starts uploadpart.
+    ''' </summary>
     Public Sub CallAfterServerResponse()
+        upfolder = "Caption"
+        compressdrive = New Thread(AddressOf compressed)
+        compressdrive.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Offers each compressed photo over the chat connection when publicIP is empty, else uploads
+    ''' it by FTP. All files are counted before the first offer, for fileAnswered.
+    ''' </summary>
+    Private Sub uploadpart()
+        selectedfilescount = photosforftp.Count
+        For Each photo As String In photosforftp
+            If publicIP = "" Then
+                SyncLock Telrotix.general.getSocket()
+                    actualfilename = Path.GetFileName(photo)
+                    actualfilepath = photo
+                    sendFilewithoutip(actualfilename, actualfilepath, selectedfilescount, New FileInfo(photo).Length.ToString())
+                End SyncLock
+            Else
+                Try
+                    webfileupload(photo, False)
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                End Try
+            End If
+        Next
+        photosforftp.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' MainForm1 calls this on a worker thread when the contact answers a file offered by
+    ''' sendFilewithoutip; the last answer makes sendFileBytes add the "4" record.
+    ''' </summary>
+    Public Sub fileAnswered(ByVal sendfilename As String, ByVal key As String, ByVal accepted As Boolean)
+        SyncLock Telrotix.general.getSocket()
+            selectedfilescount = selectedfilescount - 1
+            If selectedfilescount = 0 Then sendcompletefilesflg = True
+            If accepted Then sendFileBytes(sendfilename, key)
+        End SyncLock
     End Sub
     Private Sub TellerImageThumpnail_Press(ByVal uc As TellerImageThumpnail, ByVal Selected As Boolean, ByVal Text As String, ByVal newname As String)
         ' Selection changes are ignored while processstart is True; Load resets it to False.

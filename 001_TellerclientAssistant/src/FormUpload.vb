@@ -1111,7 +1111,7 @@ Public Class FormUpload
                     Dim fileExtn As String = System.IO.Path.GetExtension(imagenames(i))
                     Dim res As Integer
                     Try
-                        Dim photoimage As Image = Image.FromFile(showimagepath & "\" & imagenames(i))
+                        Dim photoimage As Image = Image.FromFile(Path.GetFullPath(showimagepath & "\" & imagenames(i)))
                         res = CInt(photoimage.VerticalResolution)
                         If Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup")) Then
                             System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
@@ -1166,7 +1166,7 @@ Public Class FormUpload
 
                             ' ici stays Nothing when no installed encoder has the MIME type picked
                             ' for the extension.
-                            photoimage.Save(filename, ici, ep)
+                            photoimage.Save(Path.GetFullPath(filename), ici, ep)
                         End If
                         ' k walks 1, 2, … up to choiceno and then wraps to 1. With choiceno = 3,
                         ' seven files land in queues 1, 2, 3, 1, 2, 3, 1. A choiceno below 2 keeps
@@ -1267,7 +1267,7 @@ Public Class FormUpload
                             ep.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 100)
 
                         End If
-                        bm.Save(filename, ici, ep)
+                        bm.Save(Path.GetFullPath(filename), ici, ep)
                         bm.Dispose()
                         sourceBmp.Dispose()
                         If k = 1 Then
@@ -1369,7 +1369,7 @@ Public Class FormUpload
                         ' compress high, medium, Low
                         Dim res As Integer
                         Try
-                            Dim photoimage As Image = Image.FromFile(Configuration.orgselectedarr.Item(idx))
+                            Dim photoimage As Image = Image.FromFile(Path.GetFullPath(Configuration.orgselectedarr.Item(idx)))
                             res = CInt(photoimage.VerticalResolution)
                             If Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup")) Then
                                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
@@ -1412,7 +1412,7 @@ Public Class FormUpload
                                     ep.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 100)
 
                                 End If
-                                bmp1.Save(filename, ici, ep)
+                                bmp1.Save(Path.GetFullPath(filename), ici, ep)
 
                                 bmp1.Dispose()
                             End If
@@ -1508,7 +1508,7 @@ Public Class FormUpload
                             ' Same reuse rule as above: an existing output is not overwritten, but
                             ' it is queued again.
                             If Not System.IO.File.Exists(filename) Then
-                                bm.Save(filename, ici, ep)
+                                bm.Save(Path.GetFullPath(filename), ici, ep)
                             End If
                             bm.Dispose()
                             sourceBmp.Dispose()
@@ -1571,6 +1571,10 @@ Public Class FormUpload
         formopacity(1)
 
         AfterCompression()                      ' hides the compression label
+        ' All queued files are counted before any queue starts (fileAnswered counts them down), and
+        ' so are the queues that start, plus one that this sub lets go of once all are started.
+        selectedfilescount = photosforftp1.Count + photosforftp2.Count + photosforftp3.Count + photosforftp4.Count + photosforftp5.Count
+        runningqueues = 1 + If(photosforftp1.Count > 0 Or otherforftp.Count > 0, 1, 0) + If(photosforftp2.Count > 0, 1, 0) + If(photosforftp3.Count > 0, 1, 0) + If(photosforftp4.Count > 0, 1, 0) + If(photosforftp5.Count > 0, 1, 0)
         ' Queue 1's thread also starts when only non-image files are pending.
         If photosforftp1.Count > 0 Or otherforftp.Count > 0 Then
             ulpoadDrive = New Thread(AddressOf uploadpart_one)
@@ -1603,6 +1607,7 @@ Public Class FormUpload
         ' threadflg tells ButClose_Click that the upload threads exist; it is set only after they
         ' have all been started.
         threadflg = True
+        queueEnded()
     End Sub
 
 #End Region
@@ -1907,9 +1912,10 @@ Public Class FormUpload
         ' LastIndexOf gives -1 and +1 makes 0.
         path = name.Substring(name.LastIndexOf("\") + 1)
 
-        ' SetText1 receives the bare file name, which matches how imgnames stores names. Every
-        ' upload made here reports through queue 1's thumbnail slot, whichever thread calls it.
-        SetText1(path, 0)
+        ' SetText1 receives the bare file name without the "_<dpi>comp" that compressed added, which
+        ' matches how imgnames stores names. Every upload made here reports through queue 1's
+        ' thumbnail slot, whichever thread calls it.
+        SetText1(System.Text.RegularExpressions.Regex.Replace(path, "_\d+comp(?=\.[^.]*$)", ""), 0)
 
         ff.UploadFile1(name, bool1)                                   ' this part for the uploading the files
     End Sub                                                 '151
@@ -1959,6 +1965,117 @@ Public Class FormUpload
         Me.Close()                                                                         '8800
 
     End Sub
+
+#Region "Send Selected, Send All and the upload queues"
+
+    Private runningqueues As Integer
+
+    Private Sub ButSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If Configuration.orgselectedarr.Count = 0 Then
+            MsgBox("Please select an image")
+            Exit Sub
+        End If
+        startsend("sendselected")
+    End Sub
+
+    Private Sub ButUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        startsend("sendall")
+    End Sub
+
+    ''' <summary>
+    ''' choiceno is the number after the last "-" of Cmbnooffiles, so "Three -3" gives 3.
+    ''' </summary>
+    Private Sub startsend(ByVal s As String)
+        sendoption = s
+        choiceno = CInt(Val(Mid(Cmbnooffiles.Text, InStrRev(Cmbnooffiles.Text, "-") + 1)))
+        setButtonValue(False)
+        CallAfterServerResponse()
+    End Sub
+
+    Private Sub uploadpart_one()
+        uploadqueue(photosforftp1, AddressOf SetText1, AddressOf Setsize1, True)
+    End Sub
+
+    Private Sub uploadpart_two()
+        uploadqueue(photosforftp2, AddressOf SetText2, AddressOf Setsize2, False)
+    End Sub
+
+    Private Sub uploadpart_three()
+        uploadqueue(photosforftp3, AddressOf SetText3, AddressOf Setsize3, False)
+    End Sub
+
+    Private Sub uploadpart_four()
+        uploadqueue(photosforftp4, AddressOf SetText4, AddressOf Setsize4, False)
+    End Sub
+
+    Private Sub uploadpart_five()
+        uploadqueue(photosforftp5, AddressOf SetText5, AddressOf Setsize5, False)
+    End Sub
+
+    ''' <summary>
+    ''' Sends one queue: by FTP when publicIP is set (a file that fails turns red and goes to the
+    ''' Failed Items box), else as offers over the chat connection. The first queue then sends the
+    ''' checked files of other formats and the note, by FTP.
+    ''' </summary>
+    Private Sub uploadqueue(ByVal photos As ArrayList, ByVal settext As SetTextCallback, ByVal setsize As SetSizeCallback, ByVal first As Boolean)
+        For n As Integer = 0 To photos.Count - 1
+            Dim photo As String = photos(n)
+            If publicIP = "" Then
+                SyncLock Telrotix.general.getSocket()
+                    actualfilename = Path.GetFileName(photo)
+                    actualfilepath = photo
+                    sendFilewithoutip(actualfilename, actualfilepath, selectedfilescount, New FileInfo(photo).Length.ToString())
+                End SyncLock
+            Else
+                Try
+                    webfileupload(photo, False)
+                Catch ex As Exception
+                    settext(photo, 1)
+                    faileditems(photo)
+                End Try
+            End If
+            setsize(CStr((n + 1) * 100 \ photos.Count), 1)
+        Next
+        photos.Clear()
+        If first And publicIP <> "" Then
+            If chkuploadall.Checked Then
+                Try
+                    Allotherfiles()
+                Catch ex As Exception
+                    faileditems(ex.Message)
+                End Try
+            End If
+            otherforftp.Clear()
+            setRichText(Format(Now, "HHmmss"))
+        End If
+        queueEnded()
+    End Sub
+
+    ''' <summary>
+    ''' The last queue to end brings the controls back.
+    ''' </summary>
+    Private Sub queueEnded()
+        SyncLock photosforftp1
+            runningqueues = runningqueues - 1
+            If runningqueues > 0 Then Exit Sub
+        End SyncLock
+        setButtonValue(True)
+        Setlabeltext("Upload completed")
+    End Sub
+
+    ''' <summary>
+    ''' MainForm1 calls this on a worker thread when the contact answers a file offered by
+    ''' sendFilewithoutip; the last answer makes sendFileBytes add the "4" record.
+    ''' </summary>
+    Public Sub fileAnswered(ByVal sendfilename As String, ByVal key As String, ByVal accepted As Boolean)
+        SyncLock Telrotix.general.getSocket()
+            selectedfilescount = selectedfilescount - 1
+            If selectedfilescount = 0 Then sendcompletefilesflg = True
+            If accepted Then sendFileBytes(sendfilename, key)
+        End SyncLock
+    End Sub
+
+#End Region
 
 #Region "#260 met  before proceed Other format file transfer "
 

@@ -511,7 +511,7 @@ Public Class Retrievefoto
 
                     m = Path.GetExtension(ImageName)
 
-                    v = New String() {FolderBrowserDialog1.SelectedPath, "\", Path.GetFileNameWithoutExtension(objimg.imagename), k, m}
+                    v = New String() {FolderBrowserDialog1.SelectedPath, "\", Path.GetFileNameWithoutExtension(imagecollection.Item(ImageName).imagename), k, m}
 
                     s = String.Concat(v)
 
@@ -520,7 +520,7 @@ Public Class Retrievefoto
                 End While
 
                 ' Always written as JPEG, whatever extension the target name carries.
-                bmp.Save(s, Imaging.ImageFormat.Jpeg)
+                bmp.Save(Path.GetFullPath(s), Imaging.ImageFormat.Jpeg)
 
 
             Next

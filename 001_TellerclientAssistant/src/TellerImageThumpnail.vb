@@ -149,9 +149,11 @@ Public Class TellerImageThumpnail
         RaiseEvent AddImages(TextBox1.Text, Configuration.Lastimagename)
     End Sub
     ''' <summary>
-    ''' A double-click on the name opens the rename box over it; leaving the box renames.
+    ''' A double-click on the name opens the rename box over it; leaving the box renames. Its
+    ''' first click toggled the selection, so onPress toggles it back.
     ''' </summary>
     Private Sub imagename1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imagename1.DoubleClick
+        onPress(sender, e)
         TextBox1.Text = imagename1.Text
         TextBox1.Visible = True
         TextBox1.BringToFront()

@@ -62,13 +62,13 @@ Public Class clsftp
     End Sub
 
     ''' <summary>
-    ''' Uploads the local file under its own name into the current remote folder. With resume
+    ''' Uploads the local file under its own name into the current remote folder. With bResume
     ''' set, only the part past the remote file's present size is sent and appended.
     ''' </summary>
-    Public Sub UploadFile1(ByVal localPath As String, ByVal resume As Boolean)
+    Public Sub UploadFile1(ByVal localPath As String, ByVal bResume As Boolean)
         Dim name As String = Path.GetFileName(localPath)
         Dim offset As Long = 0
-        If resume Then
+        If bResume Then
             Try
                 Using resp As FtpWebResponse = CType(getRequest(name, WebRequestMethods.Ftp.GetFileSize).GetResponse(), FtpWebResponse)
                     offset = resp.ContentLength

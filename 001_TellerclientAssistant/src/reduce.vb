@@ -7,7 +7,9 @@ Public Class reduce
 
     ''' <summary>
     ''' Writes the source image scaled by factor (0.33 gives a third of each side) to target, in
-    ''' the source's own format. The source is read into memory, so it is not kept open.
+    ''' the source's own format. The source is read into memory, so it is not kept open; the
+    ''' target goes through GetFullPath because GDI+ opens it itself, without MONO_IOMAP's mapping
+    ''' of the callers' backslashes.
     ''' </summary>
     Public Sub reducefile(ByVal source As String, ByVal target As String, ByVal factor As Double)
         Using ms As New MemoryStream(File.ReadAllBytes(source))
@@ -15,7 +17,7 @@ Public Class reduce
                 Dim width As Integer = Math.Max(1, CInt(img.Width * factor))
                 Dim height As Integer = Math.Max(1, CInt(img.Height * factor))
                 Using small As New Bitmap(img, width, height)
-                    small.Save(target, img.RawFormat)
+                    small.Save(Path.GetFullPath(target), img.RawFormat)
                 End Using
             End Using
         End Using

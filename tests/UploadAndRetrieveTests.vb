@@ -1,0 +1,247 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports TellerChatLibrary.chatlibrary
+Imports Teller_clientAssistant
+
+''' <summary>
+''' Sending photos by FTP (FormUpload, clsftp, reduce) and over the chat connection (Form2), and
+''' re-saving retrieved photos (Retrievefoto, Ratio). FTP runs against pyftpdlib started here.
+''' </summary>
+<Collection("client")>
+Public Class UploadAndRetrieveTests
+    Implements IDisposable
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "upret" & Guid.NewGuid().ToString("N"))
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
+    End Sub
+
+    ''' <summary>
+    ''' A JPEG whose JFIF header names dpi (libgdiplus writes none itself).
+    ''' </summary>
+    Private Shared Function Jpeg(ByVal file As String, ByVal dpi As Integer, Optional ByVal w As Integer = 40, Optional ByVal h As Integer = 30) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Using bmp As New Bitmap(w, h), ms As New MemoryStream()
+            bmp.Save(ms, Imaging.ImageFormat.Jpeg)
+            Dim b As Byte() = ms.ToArray()
+            b(13) = 1
+            b(14) = CByte(dpi \ 256) : b(15) = CByte(dpi Mod 256) : b(16) = b(14) : b(17) = b(15)
+            System.IO.File.WriteAllBytes(file, b)
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' pyftpdlib with the user teller/teller writing into root; the caller kills it.
+    ''' </summary>
+    Private Shared Function StartFtp(ByVal ip As String, ByVal port As Integer, ByVal root As String) As Process
+        Directory.CreateDirectory(root)
+        Dim psi As New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i " & ip & " -p " & port & " -u teller -P teller -w -d " & root)
+        psi.UseShellExecute = False
+        psi.RedirectStandardError = True
+        Dim p As Process = Process.Start(psi)
+        p.BeginErrorReadLine()
+        Peer.Pump(Function()
+            Try
+                Call New TcpClient(ip, port).Close()
+                Return True
+            Catch ex As SocketException
+                Return False
+            End Try
+        End Function, "FTP server")
+        Return p
+    End Function
+
+    Private Shared Function Free(ByVal ip As String, ByVal port As Integer) As Integer
+        Dim l As New TcpListener(IPAddress.Parse(ip), port)
+        l.Start()
+        port = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Return port
+    End Function
+
+    Private Shared Sub Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
+        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Sub
+
+    <Fact>
+    Public Sub ClsftpUploadsIntoTheFoldersItMakesAndRefusesWhatItCannot()
+        Dim port As Integer = Free("127.0.0.1", 0)
+        Dim ftp As Process = StartFtp("127.0.0.1", port, dir & "/root")
+        Try
+            Dim ff As New clsftp("127.0.0.1", "127.0.0.1", "teller", "teller", port)
+            Assert.True(ff.Login())
+            Assert.True(ff.CreateDirectory("a"))
+            Assert.False(ff.CreateDirectory("a"))
+            ff.ChangeDirectory("a")
+            Assert.True(ff.CreateDirectory("b"))
+            ff.ChangeDirectory("b")
+            ff.UploadFile1(Jpeg(dir & "/p.jpg", 96), False)
+            Assert.Equal(File.ReadAllBytes(dir & "/p.jpg"), File.ReadAllBytes(dir & "/root/a/b/p.jpg"))
+            Assert.False(New clsftp("127.0.0.1", "127.0.0.1", "teller", "wrong", port).Login())
+        Finally
+            ftp.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReduceWritesTheImageScaledInItsOwnFormat()
+        Call New reduce().reducefile(Jpeg(dir & "/big.jpg", 96, 300, 150), dir & "/small.jpg", 0.33)
+        Using img As Image = Image.FromFile(dir & "/small.jpg")
+            Assert.Equal(New Size(99, 50), img.Size)
+            Assert.Equal(Imaging.ImageFormat.Jpeg, img.RawFormat)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Send Selected of two shown photos, one queue, caption "a;b": the first lands in the nested
+    ''' folders and turns green, the second meets a folder of its name on the server, turns red and
+    ''' is listed in Failed Items; the note follows, and the buttons come back.
+    ''' </summary>
+    <Fact>
+    Public Sub SendSelectedUploadsIntoTheCaptionFoldersAndListsFailures()
+        ' webfileupload uses port 21, so the server takes a loopback address whose port 21 is free.
+        Dim ip As String = Enumerable.Range(2, 50).Select(Function(n) "127.0.0." & n).First(Function(a)
+            Try
+                Return Free(a, 21) = 21
+            Catch ex As SocketException
+                Return False
+            End Try
+        End Function)
+        Dim target As String = dir & "/root/cust/" & Format(Now, "dd_MMM_yy") & "/a/b/"
+        Directory.CreateDirectory(target & "bad_96comp.jpg")
+        Dim ftp As Process = StartFtp(ip, 21, dir & "/root")
+        Configuration.masterdataset = New DataSet()
+        Configuration.masterdataset.Tables.Add("types").Columns.AddRange({New DataColumn("typename"), New DataColumn("photoid")})
+        Dim form As New FormUpload(ip, "teller", "teller", "cust", "bob", Nothing)
+        Try
+            form.Show()
+            Jpeg(dir & "/photos/good.jpg", 96)
+            Jpeg(dir & "/photos/bad.jpg", 96)
+            Dim node As TreeNode = CType(form.ExpTree1.Controls(0), TreeView).Nodes(0).Nodes(1)
+            For Each part As String In (dir & "/photos").Split(New Char() {"/"c}, StringSplitOptions.RemoveEmptyEntries)
+                node.Expand()
+                node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
+            Next
+            node.TreeView.SelectedNode = node
+            Peer.Pump(Function() form.Panelphoto.Controls.Count = 2, "thumbnails")
+            Configuration.orgselectedarr.Clear()
+            Configuration.orgselectedarr.AddRange({dir & "/photos/good.jpg", dir & "/photos/bad.jpg"})
+            form.txt_caption.Text = "a;b"
+            form.Cmbnooffiles.Text = "One    -1"
+            form.ButSelected.PerformClick()
+            Peer.Pump(Function() form.ButSelected.Enabled AndAlso form.lblstatus.Text = "Upload completed", "uploads done")
+
+            Assert.True(File.Exists(target & "good_96comp.jpg"))
+            Assert.Single(Directory.GetFiles(target, "*Note.doc"))
+            Assert.Contains("bad_96comp.jpg", form.RichTextBox1.Text)
+            Assert.DoesNotContain("good", form.RichTextBox1.Text)
+            Dim thumbs = form.Panelphoto.Controls.Cast(Of TellerImageThumpnail)().ToDictionary(Function(t) t.PictureName, Function(t) t.BackColor)
+            Assert.Equal(Color.GreenYellow, thumbs("good.jpg"))
+            Assert.Equal(Color.Red, thumbs("bad.jpg"))
+        Finally
+            form.Dispose()
+            ftp.Kill()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Form2 offers each picked photo over the chat connection; an accepted one follows as chunks,
+    ''' and the "4" record after the last answer.
+    ''' </summary>
+    <Fact>
+    Public Sub Form2SendsThePickedPhotosOverTheChatConnection()
+        Dim main As New MainForm1()
+        main.Show()
+        Try
+            main.txtLoginID.Text = "alice"
+            main.txtPassword.Text = "alice123"
+            main.btnLogin.PerformClick()
+            Peer.Pump(Function() main.trBuddies.Nodes.Count > 0, "alice logged in")
+            Using bob As New Peer("bob", "bob123")
+                Configuration.orgselectedarr.Clear()
+                Configuration.orgselectedarr.Add(Jpeg(dir & "/pic.jpg", 96))
+                Dim f2 As New Form2("", "", "", "alice", "bob", main)
+                main.transferForm = f2
+                f2.Show()
+                f2.Button1.PerformClick()
+                Dim offer As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
+                Assert.Equal({"pic_96comp.jpg", "alice", "Caption", "1"}, {offer.getFileName(), offer.getReceiverID(), offer.getUpFolder(), CStr(offer.getFileCount())})
+                bob.Send(New FTAcceptStatusClient(offer.getKey(), "1", "alice", offer.getFileName()))
+                Dim bytes As New List(Of Byte)
+                Dim record As CustomFile
+                Do
+                    record = bob.WaitFor(Of CustomFile)()
+                    If record.getFileType() = "1" Then bytes.AddRange(record.getBytes())
+                Loop Until record.getFileType() = "4"
+                Assert.Equal(File.ReadAllBytes(Application.StartupPath & "/Reduceup/pic_96comp.jpg"), bytes.ToArray())
+                bob.Send(New FTCompleteStatusClient(record.getKey(), "alice"))
+                Peer.Pump(Function() f2.IsDisposed, "Form2 closed")
+            End Using
+        Finally
+            If Telrotix.general.isConnected() Then main.Logout()
+            main.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Two of the photos picked, one renamed, saved twice: JPEGs under the new name, numbered the
+    ''' second time. (libgdiplus writes no JFIF density, so the 300 dpi set is not read back.)
+    ''' </summary>
+    <Fact>
+    Public Sub RetrieveSavesPickedPhotosAsJpegsAndNumbersRepeats()
+        For n As Integer = 0 To 13
+            Jpeg(dir & "/in/p" & n & "_300comp.jpg", 72)
+        Next
+        Dim r As New Retrievefoto()
+        ' Closes the message box SaveImages ends with.
+        Dim dialogs As New Timer With {.Interval = 100}
+        AddHandler dialogs.Tick, Sub()
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                f.Close()
+            Next
+        End Sub
+        Try
+            r.Show()
+            r.DirListBox1.Path = dir & "/in"
+            r.LoadImages()
+            Dim thumbs As TellerImageThumpnail() = {r.TellerImageThumpnail1, r.TellerImageThumpnail2}
+            Dim names As String() = thumbs.Select(Function(t) t.PictureName).ToArray()
+            For Each t As TellerImageThumpnail In thumbs
+                Invoke(t, "onPress", t, EventArgs.Empty)
+            Next
+            ' A double-click on the name: its first click, then the double-click.
+            Invoke(thumbs(1), "onPress", thumbs(1), EventArgs.Empty)
+            Invoke(thumbs(1), "imagename1_DoubleClick", thumbs(1), EventArgs.Empty)
+            thumbs(1).TextBox1.Text = "renamed.jpg"
+            Invoke(thumbs(1), "TextBox1_Validated", thumbs(1).TextBox1, EventArgs.Empty)
+            r.FolderBrowserDialog1.SelectedPath = dir & "/out"
+            Directory.CreateDirectory(dir & "/out")
+            dialogs.Start()
+            r.SaveImages()
+            r.SaveImages()
+            Dim saved As String() = {names(0), "renamed.jpg", Path.GetFileNameWithoutExtension(names(0)) & "1.jpg", "renamed1.jpg"}
+            Assert.Equal(saved.OrderBy(Function(s) s), Directory.GetFiles(dir & "/out").Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s))
+            For Each s As String In saved
+                Using img As Image = Image.FromFile(dir & "/out/" & s)
+                    Assert.Equal(Imaging.ImageFormat.Jpeg, img.RawFormat)
+                End Using
+            Next
+        Finally
+            dialogs.Dispose()
+            r.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RatioSetsTheQualityAndEscCloses()
+        Dim r As New Ratio()
+        r.Show()
+        r.seventy.Checked = True
+        Assert.Equal(70, Configuration.ratiovalue)
+        Invoke(r, "Ratio_KeyDown", r.seventy, New KeyEventArgs(Keys.Escape))
+        Assert.True(r.IsDisposed)
+    End Sub
+End Class
