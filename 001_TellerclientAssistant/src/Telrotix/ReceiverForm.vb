@@ -342,7 +342,7 @@ Public Class ReceiverForm
                         Dim img As System.Drawing.Bitmap = CType(System.Drawing.Bitmap.FromStream(ms), System.Drawing.Bitmap)
                         img.SetResolution(CSng(resolution), CSng(resolution))
 
-                        img.Save(receivefilename, Imaging.ImageFormat.Jpeg)
+                        img.Save(Path.GetFullPath(receivefilename), Imaging.ImageFormat.Jpeg)
                     End If
 
                 End If
