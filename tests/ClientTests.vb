@@ -136,6 +136,25 @@ Public Class ClientTests
         Assert.NotNull(OpenForm(Of LogoutForm)())
     End Sub
 
+    ''' <summary>
+    ''' Logout does not fit on the 340-wide toolbar; clicked in its overflow menu it logs out.
+    ''' </summary>
+    <Fact>
+    Public Sub LogoutFromTheToolbarsOverflowLogsOutAndTellsTheContacts()
+        LoginAlice()
+        Using bob As New Peer("bob", "bob123")
+            Assert.Equal(ToolStripItemPlacement.Overflow, main.LogoutButton.Placement)
+            ' The user opens the overflow menu and clicks the item: under Mono the menu's
+            ' OnMouseUp raises the menu's own ItemClicked.
+            main.ToolStrip1.OverflowButton.ShowDropDown()
+            Dim menu As ToolStrip = main.LogoutButton.GetCurrentParent()
+            GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(menu, {New ToolStripItemClickedEventArgs(main.LogoutButton)})
+            Assert.True(main.txtLoginID.Visible)
+            Assert.NotNull(OpenForm(Of LogoutForm)())
+            Assert.False(bob.WaitFor(Of ClientStatus)(Function(s) Not s.getStatus()).getStatus())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub WrongPasswordIsRefusedAndLeavesTheUserLoggedOut()
         LoginAs("alice", "wrong")

@@ -96,37 +96,78 @@ Public Class UploadAndRetrieveTests
     End Sub
 
     ''' <summary>
-    ''' Send Selected of two shown photos, one queue, caption "a;b": the first lands in the nested
-    ''' folders and turns green, the second meets a folder of its name on the server, turns red and
-    ''' is listed in Failed Items; the note follows, and the buttons come back.
+    ''' pyftpdlib on port 21 (webfileupload's port) of a loopback address whose port 21 is free.
     ''' </summary>
-    <Fact>
-    Public Sub SendSelectedUploadsIntoTheCaptionFoldersAndListsFailures()
-        ' webfileupload uses port 21, so the server takes a loopback address whose port 21 is free.
-        Dim ip As String = Enumerable.Range(2, 50).Select(Function(n) "127.0.0." & n).First(Function(a)
+    Private Function StartFtp21(ByRef ip As String) As Process
+        ip = Enumerable.Range(2, 50).Select(Function(n) "127.0.0." & n).First(Function(a)
             Try
                 Return Free(a, 21) = 21
             Catch ex As SocketException
                 Return False
             End Try
         End Function)
-        Dim target As String = dir & "/root/cust/" & Format(Now, "dd_MMM_yy") & "/a/b/"
-        Directory.CreateDirectory(target & "bad_96comp.jpg")
-        Dim ftp As Process = StartFtp(ip, 21, dir & "/root")
+        Return StartFtp(ip, 21, dir & "/root")
+    End Function
+
+    Private Shared Function ShowUploadForm(ByVal ip As String) As FormUpload
         Configuration.masterdataset = New DataSet()
         Configuration.masterdataset.Tables.Add("types").Columns.AddRange({New DataColumn("typename"), New DataColumn("photoid")})
         Dim form As New FormUpload(ip, "teller", "teller", "cust", "bob", Nothing)
+        form.Show()
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Selects the folder in the form's tree, as a click does, and waits for its thumbnails.
+    ''' </summary>
+    Private Shared Sub ShowFolder(ByVal form As FormUpload, ByVal folder As String, ByVal photos As Integer)
+        Dim node As TreeNode = CType(form.ExpTree1.Controls(0), TreeView).Nodes(0).Nodes(1)
+        For Each part As String In folder.Split(New Char() {"/"c}, StringSplitOptions.RemoveEmptyEntries)
+            node.Expand()
+            node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
+        Next
+        node.TreeView.SelectedNode = node
+        Peer.Pump(Function() form.Panelphoto.Controls.Count = photos AndAlso form.Panelphoto.Controls.Cast(Of TellerImageThumpnail)().All(Function(t) File.Exists(folder & "/" & t.PictureName)), "thumbnails of " & folder)
+    End Sub
+
+    ''' <summary>
+    ''' Each new folder's photos are cached while the loading panel shows, set from a worker thread;
+    ''' the second folder used to end the program with a stack overflow.
+    ''' </summary>
+    <Fact>
+    Public Sub ChoosingFolderAfterFolderShowsEachOnesThumbnails()
+        Dim form As FormUpload = ShowUploadForm("")
         Try
-            form.Show()
+            For n As Integer = 1 To 3
+                For k As Integer = 1 To n
+                    Jpeg(dir & "/f" & n & "/p" & k & ".jpg", 96)
+                Next
+            Next
+            For n As Integer = 1 To 3
+                ShowFolder(form, dir & "/f" & n, n)
+            Next
+            Assert.False(form.Panel1.Visible)
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Send Selected of two shown photos, one queue, caption "a;b": the first lands in the nested
+    ''' folders and turns green, the second meets a folder of its name on the server, turns red and
+    ''' is listed in Failed Items; the note follows, and the buttons come back.
+    ''' </summary>
+    <Fact>
+    Public Sub SendSelectedUploadsIntoTheCaptionFoldersAndListsFailures()
+        Dim ip As String = Nothing
+        Dim target As String = dir & "/root/cust/" & Format(Now, "dd_MMM_yy") & "/a/b/"
+        Directory.CreateDirectory(target & "bad_96comp.jpg")
+        Dim ftp As Process = StartFtp21(ip)
+        Dim form As FormUpload = ShowUploadForm(ip)
+        Try
             Jpeg(dir & "/photos/good.jpg", 96)
             Jpeg(dir & "/photos/bad.jpg", 96)
-            Dim node As TreeNode = CType(form.ExpTree1.Controls(0), TreeView).Nodes(0).Nodes(1)
-            For Each part As String In (dir & "/photos").Split(New Char() {"/"c}, StringSplitOptions.RemoveEmptyEntries)
-                node.Expand()
-                node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
-            Next
-            node.TreeView.SelectedNode = node
-            Peer.Pump(Function() form.Panelphoto.Controls.Count = 2, "thumbnails")
+            ShowFolder(form, dir & "/photos", 2)
             Configuration.orgselectedarr.Clear()
             Configuration.orgselectedarr.AddRange({dir & "/photos/good.jpg", dir & "/photos/bad.jpg"})
             form.txt_caption.Text = "a;b"
@@ -148,11 +189,42 @@ Public Class UploadAndRetrieveTests
     End Sub
 
     ''' <summary>
-    ''' Form2 offers each picked photo over the chat connection; an accepted one follows as chunks,
-    ''' and the "4" record after the last answer.
+    ''' Send All with three queues uploading at once: every photo arrives as compressed into the
+    ''' caption folders, none fails, and another folder can still be chosen after the send.
     ''' </summary>
     <Fact>
-    Public Sub Form2SendsThePickedPhotosOverTheChatConnection()
+    Public Sub SendAllWithSeveralQueuesUploadsEveryPhoto()
+        Dim ip As String = Nothing
+        Dim ftp As Process = StartFtp21(ip)
+        Dim form As FormUpload = ShowUploadForm(ip)
+        Try
+            For k As Integer = 1 To 5
+                Jpeg(dir & "/five/p" & k & ".jpg", 72 * k)
+            Next
+            Jpeg(dir & "/next/n.jpg", 96)
+            ShowFolder(form, dir & "/five", 5)
+            form.txt_caption.Text = "a;b"
+            form.Cmbnooffiles.Text = "Three -3"
+            form.ButUpload.PerformClick()
+            Peer.Pump(Function() form.ButUpload.Enabled AndAlso form.lblstatus.Text = "Upload completed", "uploads done")
+
+            Dim target As String = dir & "/root/cust/" & Format(Now, "dd_MMM_yy") & "/a/b/"
+            For k As Integer = 1 To 5
+                Dim name As String = "p" & k & "_" & 72 * k & "comp.jpg"
+                Assert.Equal(File.ReadAllBytes(Application.StartupPath & "/Reduceup/" & name), File.ReadAllBytes(target & name))
+            Next
+            Assert.Equal("", form.RichTextBox1.Text)
+            ShowFolder(form, dir & "/next", 1)
+        Finally
+            form.Dispose()
+            ftp.Kill()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Logs alice in with the main window and runs the body with bob as her contact.
+    ''' </summary>
+    Private Shared Sub AsAliceWithBob(ByVal body As Action(Of MainForm1, Peer))
         Dim main As New MainForm1()
         main.Show()
         Try
@@ -161,29 +233,74 @@ Public Class UploadAndRetrieveTests
             main.btnLogin.PerformClick()
             Peer.Pump(Function() main.trBuddies.Nodes.Count > 0, "alice logged in")
             Using bob As New Peer("bob", "bob123")
-                Configuration.orgselectedarr.Clear()
-                Configuration.orgselectedarr.Add(Jpeg(dir & "/pic.jpg", 96))
-                Dim f2 As New Form2("", "", "", "alice", "bob", main)
-                main.transferForm = f2
-                f2.Show()
-                f2.Button1.PerformClick()
-                Dim offer As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
-                Assert.Equal({"pic_96comp.jpg", "alice", "Caption", "1"}, {offer.getFileName(), offer.getReceiverID(), offer.getUpFolder(), CStr(offer.getFileCount())})
-                bob.Send(New FTAcceptStatusClient(offer.getKey(), "1", "alice", offer.getFileName()))
-                Dim bytes As New List(Of Byte)
-                Dim record As CustomFile
-                Do
-                    record = bob.WaitFor(Of CustomFile)()
-                    If record.getFileType() = "1" Then bytes.AddRange(record.getBytes())
-                Loop Until record.getFileType() = "4"
-                Assert.Equal(File.ReadAllBytes(Application.StartupPath & "/Reduceup/pic_96comp.jpg"), bytes.ToArray())
-                bob.Send(New FTCompleteStatusClient(record.getKey(), "alice"))
-                Peer.Pump(Function() f2.IsDisposed, "Form2 closed")
+                body(main, bob)
             End Using
         Finally
             If Telrotix.general.isConnected() Then main.Logout()
             main.Dispose()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The chat window's File Transfer opens Form2 for bob; its button offers the picked photos.
+    ''' </summary>
+    Private Function OfferToBob(ByVal main As MainForm1, ByVal ParamArray photos As String()) As Form2
+        Configuration.orgselectedarr.Clear()
+        For Each photo As String In photos
+            Configuration.orgselectedarr.Add(Jpeg(dir & "/" & photo, 96))
+        Next
+        Telrotix.general.sendFileTransferRequest("bob", main)
+        Dim f2 As Form2 = CType(main.transferForm, Form2)
+        f2.Button1.PerformClick()
+        Return f2
+    End Function
+
+    ''' <summary>
+    ''' Form2 offers each picked photo over the chat connection; an accepted one follows as chunks,
+    ''' and the "4" record after the last answer.
+    ''' </summary>
+    <Fact>
+    Public Sub Form2SendsThePickedPhotosOverTheChatConnection()
+        AsAliceWithBob(Sub(main, bob)
+            Dim f2 As Form2 = OfferToBob(main, "pic.jpg")
+            Dim offer As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
+            Assert.Equal({"pic_96comp.jpg", "alice", "Caption", "1"}, {offer.getFileName(), offer.getReceiverID(), offer.getUpFolder(), CStr(offer.getFileCount())})
+            bob.Send(New FTAcceptStatusClient(offer.getKey(), "1", "alice", offer.getFileName()))
+            Dim bytes As New List(Of Byte)
+            Dim record As CustomFile
+            Do
+                record = bob.WaitFor(Of CustomFile)()
+                If record.getFileType() = "1" Then bytes.AddRange(record.getBytes())
+            Loop Until record.getFileType() = "4"
+            Assert.Equal(File.ReadAllBytes(Application.StartupPath & "/Reduceup/pic_96comp.jpg"), bytes.ToArray())
+            bob.Send(New FTCompleteStatusClient(record.getKey(), "alice"))
+            Peer.Pump(Function() f2.IsDisposed, "Form2 closed")
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The last answer ends the transfer whatever it is: after Yes then No the "4" record goes with
+    ''' the accepted file's key and Form2 closes on its completion; after a lone No it closes at once.
+    ''' </summary>
+    <Fact>
+    Public Sub Form2EndsTheTransferWhenTheLastAnswerIsNo()
+        AsAliceWithBob(Sub(main, bob)
+            Dim f2 As Form2 = OfferToBob(main, "yes.jpg", "no.jpg")
+            Dim accepted As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
+            Dim declined As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
+            bob.Send(New FTAcceptStatusClient(accepted.getKey(), "1", "alice", accepted.getFileName()))
+            bob.WaitFor(Of CustomFile)(Function(c) c.getFileType() = "2")
+            bob.Send(New FTAcceptStatusClient(declined.getKey(), "0", "alice", declined.getFileName()))
+            Assert.Equal(accepted.getKey(), bob.WaitFor(Of CustomFile)(Function(c) c.getFileType() = "4").getKey())
+            Assert.False(f2.IsDisposed)
+            bob.Send(New FTCompleteStatusClient(accepted.getKey(), "alice"))
+            Peer.Pump(Function() f2.IsDisposed, "Form2 closed on completion")
+
+            f2 = OfferToBob(main, "only.jpg")
+            Dim only As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
+            bob.Send(New FTAcceptStatusClient(only.getKey(), "0", "alice", only.getFileName()))
+            Peer.Pump(Function() f2.IsDisposed, "Form2 closed after the last answer")
+        End Sub)
     End Sub
 
     ''' <summary>

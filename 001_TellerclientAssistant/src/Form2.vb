@@ -593,14 +593,22 @@ Public Class Form2
 
     ''' <summary>
     ''' MainForm1 calls this on a worker thread when the contact answers a file offered by
-    ''' sendFilewithoutip; the last answer makes sendFileBytes add the "4" record.
+    ''' sendFilewithoutip; the last answer, whatever it is, ends the transfer.
     ''' </summary>
     Public Sub fileAnswered(ByVal sendfilename As String, ByVal key As String, ByVal accepted As Boolean)
         SyncLock Telrotix.general.getSocket()
             selectedfilescount = selectedfilescount - 1
             If selectedfilescount = 0 Then sendcompletefilesflg = True
-            If accepted Then sendFileBytes(sendfilename, key)
+            If accepted Then
+                sendFileBytes(sendfilename, key)
+            ElseIf sendcompletefilesflg And transferKey <> "" Then
+                ' The last answer declined: the "4" record goes with the last accepted file's key.
+                Telrotix.general.sendObject(New CustomFile(transferKey, "4", Nothing, receiverId))
+                sendcompletefilesflg = False
+            End If
         End SyncLock
+        ' No file was accepted, so no FTCompleteStatusClient comes: the window closes now.
+        If sendcompletefilesflg And Not accepted Then checkFTCompleteStatus()
     End Sub
     Private Sub TellerImageThumpnail_Press(ByVal uc As TellerImageThumpnail, ByVal Selected As Boolean, ByVal Text As String, ByVal newname As String)
         ' Selection changes are ignored while processstart is True; Load resets it to False.

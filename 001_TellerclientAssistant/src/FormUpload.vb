@@ -238,10 +238,11 @@ Public Class FormUpload
 #Region "#440 set Button value"
     Private Sub setButtonValue(ByVal value As Boolean)
 
-        ' All these controls live on the form's thread, so their InvokeRequired answers agree. And
-        ' evaluates every one of them.
+        ' All these controls are shown with the form, so their InvokeRequired answers agree. And
+        ' evaluates every one of them. The hidden cmb_ordertype and txt_noofcopy have no handle, and
+        ' under Mono their InvokeRequired is False on any thread, so they are not asked.
         If ButUpload.InvokeRequired And ButSelected.InvokeRequired _
-        And cmb_ordertype.InvokeRequired And txt_caption.InvokeRequired And txt_noofcopy.InvokeRequired _
+        And txt_caption.InvokeRequired _
         And RbH.InvokeRequired And RbM.InvokeRequired Then
 
             Dim d As New setButtonEnabled(AddressOf setButtonValue)
@@ -1650,7 +1651,7 @@ Public Class FormUpload
 
     Public Sub AfterCompression()
 
-        If lblcompress.InvokeRequired Then
+        If Me.InvokeRequired Then
 
             Dim d As New delAfterCompression(AddressOf AfterCompression)
             Me.Invoke(d)
@@ -1666,9 +1667,7 @@ Public Class FormUpload
 
     Public Sub formopacity(ByVal f As Single)
 
-        ' lblcompress is only used to ask InvokeRequired; any control on the form gives the same
-        ' answer.
-        If lblcompress.InvokeRequired Then
+        If Me.InvokeRequired Then
 
             Dim d As New delformopacity(AddressOf formopacity)
             Me.Invoke(d, New Object() {f})
@@ -1861,8 +1860,8 @@ Public Class FormUpload
         ' day, abbreviated month and two-digit year joined by underscores, from local time.
         Dim foldercreate As String = Format(Now, "dd_MMM_yy")                     ' name of the date folder on the server
         ' A new connection object is made for every file, on port 21, with publicIP passed for
-        ' both host arguments.
-        ff = New clsftp(publicIP, publicIP, userName, pwd, 21)
+        ' both host arguments. It is local, so queues that upload at the same time don't share one.
+        Dim ff As New clsftp(publicIP, publicIP, userName, pwd, 21)
         If ff.Login Then                                             ' checking the ftp login condition
             ' Both branches change into the folder, so the result does not depend on whether
             ' creation succeeded.
@@ -2065,14 +2064,22 @@ Public Class FormUpload
 
     ''' <summary>
     ''' MainForm1 calls this on a worker thread when the contact answers a file offered by
-    ''' sendFilewithoutip; the last answer makes sendFileBytes add the "4" record.
+    ''' sendFilewithoutip; the last answer, whatever it is, ends the transfer.
     ''' </summary>
     Public Sub fileAnswered(ByVal sendfilename As String, ByVal key As String, ByVal accepted As Boolean)
         SyncLock Telrotix.general.getSocket()
             selectedfilescount = selectedfilescount - 1
             If selectedfilescount = 0 Then sendcompletefilesflg = True
-            If accepted Then sendFileBytes(sendfilename, key)
+            If accepted Then
+                sendFileBytes(sendfilename, key)
+            ElseIf sendcompletefilesflg And Me.Key <> "" Then
+                ' The last answer declined: the "4" record goes with the last accepted file's key.
+                Telrotix.general.sendObject(New TellerChatLibrary.chatlibrary.CustomFile(Me.Key, "4", Nothing, receiverId))
+                sendcompletefilesflg = False
+            End If
         End SyncLock
+        ' No file was accepted, so no FTCompleteStatusClient comes: the window closes now.
+        If sendcompletefilesflg And Not accepted Then checkFTCompleteStatus()
     End Sub
 
 #End Region
@@ -2085,7 +2092,7 @@ Public Class FormUpload
     ''' caption, then starts compressed on compressdrive.
     ''' </summary>
     Public Sub CallAfterServerResponse()
-        If Me.lblcompress.InvokeRequired Then
+        If Me.InvokeRequired Then
             Dim del As New DelCallAfterServerResponse(AddressOf CallAfterServerResponse)
             Me.Invoke(del)
         Else
@@ -2112,7 +2119,7 @@ Public Class FormUpload
 #Region "445 Panel visible added"
 
     Private Sub pnlvisible(ByVal x As Boolean)
-        If (Panel1.InvokeRequired) Then
+        If (Me.InvokeRequired) Then
             Dim d As New pnlvisiblecallback(AddressOf pnlvisible)
 
             Me.Invoke(d, New Object() {x})

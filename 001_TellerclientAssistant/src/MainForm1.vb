@@ -36,6 +36,8 @@ Public Class MainForm1
     Private Sub MainForm1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         buddyTree = New BuddyTreeManager(Me)
         general.setMainForm(Me)
+        ' An item that does not fit is clicked in the overflow menu, which raises its own event.
+        AddHandler ToolStrip1.OverflowButton.DropDown.ItemClicked, AddressOf ToolStrip1_ItemClicked
     End Sub
 
 #Region "Login and logout"
@@ -93,6 +95,7 @@ Public Class MainForm1
         Dim frm As New LogoutForm()
         frm.setMessage("You have been logged out.")
         frm.Show()
+        frm.setWindowLocation(frm.Width, frm.Height)
     End Sub
 
     ''' <summary>
