@@ -113,6 +113,8 @@ Public Class ExplorerControlsTests
             d.Filter = "Text|*.txt;*.log|All|*.*"
             d.SelectedFilterIndex = 0
             d.Show()
+            Dim cancel As Button = getControl(Of Button)(d, "btnCancel")
+            Assert.True(d.ClientRectangle.Contains(d.RectangleToClient(cancel.RectangleToScreen(cancel.ClientRectangle))))
             typeAndOK(d, Path.Combine(m_dir, "report"))
             Assert.Equal(Path.Combine(m_dir, "report.txt"), d.FileName)
             typeAndOK(d, Path.Combine(m_dir, "report.csv"))

@@ -38,7 +38,8 @@ Public Class FileDialog
         m_tree.Width = 180
         Dim bottom As New Panel
         bottom.Dock = DockStyle.Bottom
-        bottom.Height = 64
+        ' The panel takes the form's width before its anchored children are placed in it.
+        bottom.Size = New Size(ClientSize.Width, 64)
         Dim lbl As New Label
         lbl.Text = "File name:"
         lbl.SetBounds(8, 10, 70, 20)
