@@ -36,8 +36,12 @@ Public Class MainForm1
     Private Sub MainForm1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         buddyTree = New BuddyTreeManager(Me)
         general.setMainForm(Me)
-        ' An item that does not fit is clicked in the overflow menu, which raises its own event.
-        AddHandler ToolStrip1.OverflowButton.DropDown.ItemClicked, AddressOf ToolStrip1_ItemClicked
+        ' An item that does not fit is clicked in the overflow menu, which raises its own event. The
+        ' menu is closed first: Logout disables the toolbar, and the menu would then stay open.
+        AddHandler ToolStrip1.OverflowButton.DropDown.ItemClicked, Sub(menu, clicked)
+                                                                       ToolStrip1.OverflowButton.HideDropDown()
+                                                                       ToolStrip1_ItemClicked(clicked.ClickedItem.Name)
+                                                                   End Sub
     End Sub
 
 #Region "Login and logout"
