@@ -35,7 +35,6 @@ Public Class FormUpload
     Private imgFormat As ImageFormat
     Private ftpserver As String
     Private fldname As String
-    Private ff As clsftp
     Private filename As String
     Private upfolder As String
     Private flg As Boolean
