@@ -132,7 +132,8 @@ Public Class UploadAndRetrieveTests
 
     ''' <summary>
     ''' Each new folder's photos are cached while the loading panel shows, set from a worker thread;
-    ''' the second folder used to end the program with a stack overflow.
+    ''' the second folder used to end the program with a stack overflow. The other-formats list
+    ''' shows only the folder's own files.
     ''' </summary>
     <Fact>
     Public Sub ChoosingFolderAfterFolderShowsEachOnesThumbnails()
@@ -143,8 +144,10 @@ Public Class UploadAndRetrieveTests
                     Jpeg(dir & "/f" & n & "/p" & k & ".jpg", 96)
                 Next
             Next
+            File.WriteAllText(dir & "/f1/doc.pdf", "")
             For n As Integer = 1 To 3
                 ShowFolder(form, dir & "/f" & n, n)
+                Assert.Equal(If(n = 1, 1, 0), form.richother.Items.Count)
             Next
             Assert.False(form.Panel1.Visible)
         Finally
@@ -242,15 +245,18 @@ Public Class UploadAndRetrieveTests
     End Sub
 
     ''' <summary>
-    ''' The chat window's File Transfer opens Form2 for bob; its button offers the picked photos.
+    ''' The chat window's File Transfer opens Form2 for bob; the photos are picked in Send Photos,
+    ''' opened after it and closed, and Form2's button offers them.
     ''' </summary>
     Private Function OfferToBob(ByVal main As MainForm1, ByVal ParamArray photos As String()) As Form2
+        Telrotix.general.sendFileTransferRequest("bob", main)
+        Dim f2 As Form2 = Application.OpenForms.OfType(Of Form2)().Last()
+        main.ToolStrip1_ItemClicked("FileTransfer")
         Configuration.orgselectedarr.Clear()
         For Each photo As String In photos
             Configuration.orgselectedarr.Add(Jpeg(dir & "/" & photo, 96))
         Next
-        Telrotix.general.sendFileTransferRequest("bob", main)
-        Dim f2 As Form2 = CType(main.transferForm, Form2)
+        Application.OpenForms.OfType(Of FormUpload)().Single().Close()
         f2.Button1.PerformClick()
         Return f2
     End Function

@@ -336,6 +336,7 @@ Public Class Form2
     End Sub
     Private Sub sendFilewithoutip(ByVal filename As String, ByVal filepath As String, ByVal filecount As Integer, ByVal filesize As String)
         Try
+            frmMain.transferForm = Me
 
 
             Dim rant As String = Telrotix.general.getRandomNumber()

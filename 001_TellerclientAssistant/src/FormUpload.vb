@@ -1680,6 +1680,7 @@ Public Class FormUpload
 #Region "Files are compressed and ready to send"
     Private Sub sendFilewithoutip(ByVal filename As String, ByVal filepath As String, ByVal filecount As Integer, ByVal filesize As String)
         Try
+            frmMain.transferForm = Me
             Dim groupchatid As String = Telrotix.general.getRandomNumber
             Dim senderid As String = Telrotix.general.getSelfLoginID
             ' The client id is the sender id and the random number joined as text, not added.
@@ -2435,7 +2436,7 @@ Public Class FormUpload
                 prgphotothread.Abort()
             End If
             Panelphoto.Controls.Clear()
-            richother.Text = ""
+            richother.Items.Clear()
 
             '------------------------------------------ 400  -----------------------------------------------'
             If SelPath = "Desktop" Then

@@ -13,8 +13,8 @@ Public Class MainForm1
     Public abortBackgroundLoginThread As Boolean
     Public receiverfrmshowflg As Boolean
     ''' <summary>
-    ''' The window that offered files over the chat connection (Form2 or FormUpload); the
-    ''' contact's answers and the completion go to it.
+    ''' The window that last offered files over the chat connection (Form2 or FormUpload, set in
+    ''' their sendFilewithoutip); the contact's answers and the completion go to it.
     ''' </summary>
     Public transferForm As Object
 
@@ -177,7 +177,6 @@ Public Class MainForm1
             Case "FileTransfer"
                 Dim settings As Specialized.NameValueCollection = System.Configuration.ConfigurationManager.AppSettings
                 Dim frm As New FormUpload(settings("FtpServer"), settings("FtpUser"), settings("FtpPassword"), general.getSelfLoginID(), selectedContact(), Me)
-                transferForm = frm
                 frm.Show()
             Case "Retrieve"
                 Call New Retrievefoto().Show()

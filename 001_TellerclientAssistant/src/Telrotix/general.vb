@@ -131,7 +131,6 @@ Namespace Telrotix
         ''' </summary>
         Public Function sendFileTransferRequest(ByVal receiverID As String, ByVal frmMain As MainForm1) As Boolean
             Dim frm As New Form2("", "", "", selfLoginID, receiverID, frmMain)
-            frmMain.transferForm = frm
             frm.Show()
             Return True
         End Function
