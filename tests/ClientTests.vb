@@ -57,6 +57,20 @@ Public Class Peer
     End Sub
 
     ''' <summary>
+    ''' A timer that closes the modal dialogs (message boxes) that the client's forms open.
+    ''' </summary>
+    Public Shared Function CloseDialogs() As Windows.Forms.Timer
+        Dim dialogs As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler dialogs.Tick, Sub()
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                f.Close()
+            Next
+        End Sub
+        dialogs.Start()
+        Return dialogs
+    End Function
+
+    ''' <summary>
     ''' Runs the client's forms until the condition holds; fails after 20 seconds.
     ''' </summary>
     Public Shared Sub Pump(ByVal condition As Func(Of Boolean), ByVal what As String)
@@ -134,6 +148,26 @@ Public Class ClientTests
         Assert.True(main.txtLoginID.Visible)
         Assert.False(general.isConnected())
         Assert.NotNull(OpenForm(Of LogoutForm)())
+    End Sub
+
+    ''' <summary>
+    ''' The contact list's lookups and the tree's member styling: a status sent twice keeps it, an
+    ''' id gives its login, alice is Acme's only customer, and an empty list answers no customer.
+    ''' </summary>
+    <Fact>
+    Public Sub BuddyLookupsAndMemberStylingFollowTheContactList()
+        LoginAlice()
+        Dim buddies As BuddyListProcessor = main.BuddyProcessorObj
+        buddies.setStatusChangeInBuddyDataset(New ClientStatus(2, True))
+        buddies.setStatusChangeInBuddyDataset(New ClientStatus(2, True))
+        Assert.Equal("1", buddies.getBuddiesDataViewWithRespectToRole("Acme", "1")(0)("Estado").ToString())
+        Assert.Equal("bob", buddies.getLoginByID(2))
+        Assert.True(buddies.OnlyOneCustomer("alice", "Acme"))
+        Call New BuddyTreeManager(main).updateBuddyTree(True, "bob")
+        Assert.Equal(Color.FromArgb(0, 0, 255), Node("bob").ForeColor)
+        Dim empty As New BuddyListProcessor()
+        Assert.Null(empty.updateBuddySet(New BuddySet("<NewDataSet />")))
+        Assert.False(empty.IsCustomerByClientIdCompanyId("alice", "Acme"))
     End Sub
 
     ''' <summary>
@@ -234,6 +268,22 @@ Public Class ClientTests
             Dim second As ReceiverForm = OpenForm(Of ReceiverForm)(Function(f) f.Visible AndAlso Not f Is rf)
             click.Invoke(second, {second, New MouseEventArgs(MouseButtons.Left, 1, 200, 330, 0)})
             Assert.Equal("0", bob.WaitFor(Of FTAcceptStatusClient)(Function(a) a.getKey() = "k2").getStatus())
+
+            ' The day's first file from carol, with no folder part, lands in her new dated folder.
+            Dim dated As String = general.GetDownloadPath() & "\carol\" & Format(Now, "dd-MMM-yy")
+            If Directory.Exists(dated) Then Directory.Delete(dated, True)
+            Using carol As New Peer("carol", "carol123"), dialogs As Windows.Forms.Timer = Peer.CloseDialogs()
+                carol.Send(New FTConfirmationClient("k3", "0", "solo.jpg", "solo.jpg", "alice", "", 1, "100"))
+                Peer.Pump(Function() OpenForm(Of ReceiverForm)(Function(f) f.msgLabel.Text.Contains("carol")) IsNot Nothing, "carol's request")
+                Dim third As ReceiverForm = OpenForm(Of ReceiverForm)(Function(f) f.msgLabel.Text.Contains("carol"))
+                click.Invoke(third, {third, New MouseEventArgs(MouseButtons.Left, 1, 50, 330, 0)})
+                carol.WaitFor(Of FTAcceptStatusClient)()
+                For Each record As String In {"0", "1", "2", "4"}
+                    carol.Send(New CustomFile("k3", record, If(record = "1", JpegBytes(72), Nothing), "alice"))
+                Next
+                carol.WaitFor(Of FTCompleteStatusClient)()
+                Assert.True(File.Exists(dated & "\solo.jpg"))
+            End Using
         End Using
     End Sub
 

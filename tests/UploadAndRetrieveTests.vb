@@ -133,7 +133,7 @@ Public Class UploadAndRetrieveTests
     ''' <summary>
     ''' Each new folder's photos are cached while the loading panel shows, set from a worker thread;
     ''' the second folder used to end the program with a stack overflow. The other-formats list
-    ''' shows only the folder's own files.
+    ''' shows only the folder's own files; an upper-case TIFF extension is a photo too.
     ''' </summary>
     <Fact>
     Public Sub ChoosingFolderAfterFolderShowsEachOnesThumbnails()
@@ -141,7 +141,7 @@ Public Class UploadAndRetrieveTests
         Try
             For n As Integer = 1 To 3
                 For k As Integer = 1 To n
-                    Jpeg(dir & "/f" & n & "/p" & k & ".jpg", 96)
+                    Jpeg(dir & "/f" & n & "/p" & k & If(k = 3, ".TIF", ".jpg"), 96)
                 Next
             Next
             File.WriteAllText(dir & "/f1/doc.pdf", "")
@@ -302,8 +302,10 @@ Public Class UploadAndRetrieveTests
             bob.Send(New FTCompleteStatusClient(accepted.getKey(), "alice"))
             Peer.Pump(Function() f2.IsDisposed, "Form2 closed on completion")
 
-            f2 = OfferToBob(main, "only.jpg")
+            ' An upper-case TIFF extension is offered like any photo.
+            f2 = OfferToBob(main, "only.TIF")
             Dim only As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
+            Assert.Equal("only_96comp.TIF", only.getFileName())
             bob.Send(New FTAcceptStatusClient(only.getKey(), "0", "alice", only.getFileName()))
             Peer.Pump(Function() f2.IsDisposed, "Form2 closed after the last answer")
         End Sub)
@@ -320,12 +322,7 @@ Public Class UploadAndRetrieveTests
         Next
         Dim r As New Retrievefoto()
         ' Closes the message box SaveImages ends with.
-        Dim dialogs As New Timer With {.Interval = 100}
-        AddHandler dialogs.Tick, Sub()
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
-                f.Close()
-            Next
-        End Sub
+        Dim dialogs As Timer = Peer.CloseDialogs()
         Try
             r.Show()
             r.DirListBox1.Path = dir & "/in"
@@ -342,7 +339,6 @@ Public Class UploadAndRetrieveTests
             Invoke(thumbs(1), "TextBox1_Validated", thumbs(1).TextBox1, EventArgs.Empty)
             r.FolderBrowserDialog1.SelectedPath = dir & "/out"
             Directory.CreateDirectory(dir & "/out")
-            dialogs.Start()
             r.SaveImages()
             r.SaveImages()
             Dim saved As String() = {names(0), "renamed.jpg", Path.GetFileNameWithoutExtension(names(0)) & "1.jpg", "renamed1.jpg"}
@@ -354,6 +350,35 @@ Public Class UploadAndRetrieveTests
             Next
         Finally
             dialogs.Dispose()
+            r.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Next on the last page stays there, so previous brings back the first page slot for slot; a
+    ''' folder without images then blanks every slot.
+    ''' </summary>
+    <Fact>
+    Public Sub RetrievePagesBackFromTheLastPageAndBlanksAFolderWithoutImages()
+        For n As Integer = 0 To 13
+            Jpeg(dir & "/in/p" & n & ".jpg", 72)
+        Next
+        Directory.CreateDirectory(dir & "/none")
+        Dim r As New Retrievefoto()
+        Try
+            r.Show()
+            Dim slots As TellerImageThumpnail() = CType(GetType(Retrievefoto).GetField("ImageThumpNails", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(r), TellerImageThumpnail())
+            r.DirListBox1.Path = dir & "/in"
+            r.LoadImages()
+            Dim firstPage As String() = slots.Select(Function(t) t.PictureName).ToArray()
+            For Each arrow As String In {"Label2_Click", "Label2_Click", "Label1_Click"}
+                Invoke(r, arrow, r, EventArgs.Empty)
+            Next
+            Assert.Equal(firstPage, slots.Select(Function(t) t.PictureName).ToArray())
+            r.DirListBox1.Path = dir & "/none"
+            r.LoadImages()
+            Assert.All(slots, Sub(t) Assert.Equal("", t.PictureName))
+        Finally
             r.Dispose()
         End Try
     End Sub

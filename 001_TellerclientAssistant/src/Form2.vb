@@ -168,9 +168,8 @@ Public Class Form2
             For i As Integer = 0 To imagenames.Count - 1 Step 1
                 Dim imageInfo As System.IO.FileInfo = New System.IO.FileInfo(showimagepath & "\" & imagenames(i))
                 filesize = imageInfo.Length
-                ' .tif and .tiff are compared without ToLower, so upper-case TIFF extensions skip
-                ' encoding. The other formats match in any case.
-                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension = ".tif" Or imageInfo.Extension = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
+                ' Every format matches in any case.
+                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension.ToLower() = ".tif" Or imageInfo.Extension.ToLower() = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
                     Dim codecs As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
                     Dim ici As ImageCodecInfo = Nothing
                     For Each codec As ImageCodecInfo In codecs
@@ -211,8 +210,9 @@ Public Class Form2
                     Dim imageFileName = imagenames(i).ToString()
                     Dim filexExtension As String = IO.Path.GetExtension(imagenames(i))
 
+                    Dim img As Image = Nothing, img2 As Image = Nothing
                     Try
-                        Dim img As Image = Image.FromFile(showimagepath & "\" & imagenames(i))
+                        img = Image.FromFile(showimagepath & "\" & imagenames(i))
                         ' Math.Round rounds halves to even, so 72.5 dpi gives 72 and 96.0 gives
                         ' 96.
                         Dim value As Integer = Math.Round(img.VerticalResolution)
@@ -224,20 +224,25 @@ Public Class Form2
                         ' Reduceup\photo_96comp.jpg. An existing file of that name is overwritten
                         ' on this path.
                         filename = Application.StartupPath & "\Reduceup\" & System.IO.Path.GetFileNameWithoutExtension(imagenames(i)) & "_" & value & "comp" & System.IO.Path.GetExtension(imagenames(i))
-                        Dim img2 As Image = img.Clone
+                        img2 = img.Clone
                         img.Save(filename, ici, ep)
                         photosforftp.Add(filename)
                         img2.Dispose()
                         img.Dispose()
                     Catch ex As Exception
+                        If Not img2 Is Nothing Then img2.Dispose()
+                        If Not img Is Nothing Then img.Dispose()
                         Dim mybitmap1 As Bitmap = Image.FromStream(New MemoryStream(File.ReadAllBytes(showimagepath & "\" & imagenames(i))), True)
                         Dim original As Bitmap = New Bitmap(mybitmap1, New Size(mybitmap1.Width, mybitmap1.Height))
                         Dim value As Integer = Math.Round(original.VerticalResolution)
                         If (Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup"))) Then
                             System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
                         End If
-                        filename = Application.StartupPath & "\Reduceup\" & System.IO.Path.GetFileNameWithoutExtension(imagenames(i))
-
+                        filename = Application.StartupPath & "\Reduceup\" & System.IO.Path.GetFileNameWithoutExtension(imagenames(i)) & "_" & value & "comp" & System.IO.Path.GetExtension(imagenames(i))
+                        original.Save(Path.GetFullPath(filename), ici, ep)
+                        original.Dispose()
+                        mybitmap1.Dispose()
+                        photosforftp.Add(filename)
                     End Try
 
                 End If
@@ -250,7 +255,7 @@ Public Class Form2
             For index As Integer = 0 To Configuration.orgselectedarr.Count - 1 Step 1
                 Dim imageInfo As System.IO.FileInfo = New System.IO.FileInfo(Configuration.orgselectedarr(index))
                 filesize = imageInfo.Length
-                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension = ".tif" Or imageInfo.Extension = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
+                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension.ToLower() = ".tif" Or imageInfo.Extension.ToLower() = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
                     Try
                         Dim codecs As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
 
@@ -287,8 +292,9 @@ Public Class Form2
                         Next
 
                         ep = New EncoderParameters(0)
+                        Dim img As Image = Nothing, img2 As Image = Nothing
                         Try
-                            Dim img As Image = Image.FromFile(Path.GetFullPath(Configuration.orgselectedarr(index)))
+                            img = Image.FromFile(Path.GetFullPath(Configuration.orgselectedarr(index)))
                             Dim value As Integer = Math.Round(img.VerticalResolution)
                             If (Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup"))) Then
                                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
@@ -297,13 +303,15 @@ Public Class Form2
                             ' A file already written under this name is reused as it is and still
                             ' queued for upload.
                             If (Not (System.IO.File.Exists(filename))) Then
-                                Dim img2 As Image = img.Clone
+                                img2 = img.Clone
                                 img2.Save(Path.GetFullPath(filename), ici, ep)
                                 img2.Dispose()
                             End If
                             photosforftp.Add(filename)
                             img.Dispose()
                         Catch ex As Exception
+                            If Not img2 Is Nothing Then img2.Dispose()
+                            If Not img Is Nothing Then img.Dispose()
                             ' Runs when FromFile throws. It decodes from an in-memory copy of the
                             ' file's bytes and redraws into a new Bitmap before saving.
                             Dim mybitmap1 As Bitmap = Image.FromStream(New MemoryStream(File.ReadAllBytes(Configuration.orgselectedarr(index))), True)
@@ -356,19 +364,21 @@ Public Class Form2
             ' the arguments of this call.
             If ex.Message.StartsWith("The input stream is not a valid binary") Or ex.Message.StartsWith("Exception of type 'System.OutOfMemoryException'") Then
                 sendFilewithoutip(actualfilename, actualfilepath, selectedfilescount, filesize)
-            ElseIf ex.Message.StartsWith("Value does not fall within the expected range") Then
+            ElseIf Not TypeOf ex Is ThreadAbortException Then
+                ' A stopped service ("Value does not fall within the expected range") or any
+                ' other failure, such as a closed socket, stops the sending.
                 MsgBox("Connection Failed........Please Try After sometime")
                 ulpoadDrive.Abort()
             End If
         End Try
     End Sub
-    Public Sub sendFileBytes(ByVal sendfilename As String, ByVal key As String)
+    Public Sub sendFileBytes(ByVal sendfilename As String, ByVal key As String, Optional ByVal retries As Integer = 0)
+        Dim fs As FileStream = Nothing
         Try
             Dim ff As System.IO.FileInfo
             Dim cf1, cf2, cf3, cf4 As CustomFile
             Dim sentFileName As String
             Dim bf As BinaryFormatter
-            Dim fs As FileStream
             Dim bs As BufferedStream
             Dim bytesToSend As Integer
             ff = New System.IO.FileInfo(sendfilename)
@@ -426,11 +436,14 @@ Public Class Form2
 
             End If
         Catch ex As Exception
-            ' Each I/O failure starts the whole file over from the first chunk, including a new
-            ' type "0" record.
-            If ex.Message.StartsWith("An I/O exception occurred.") Then
-                sendFileBytes(sendfilename, key)
-            ElseIf ex.Message.StartsWith("Value does not fall within the expected range") Then
+            If Not fs Is Nothing Then fs.Close()
+            ' An I/O failure starts the whole file over from the first chunk, including a new
+            ' type "0" record, up to three times.
+            If ex.Message.StartsWith("An I/O exception occurred.") And retries < 3 Then
+                sendFileBytes(sendfilename, key, retries + 1)
+            ElseIf Not TypeOf ex Is ThreadAbortException Then
+                ' A stopped service ("Value does not fall within the expected range") or any
+                ' other failure stops the sending with a message.
                 MsgBox("Connection Failed........Please Try After sometime")
 
 
@@ -522,6 +535,9 @@ Public Class Form2
                 End If
 
             Next
+        Else
+            ' Without a login there is no folder to upload into.
+            Throw New Exception("FTP login failed")
         End If
         ff.UploadFile1(name, bool1)
     End Sub

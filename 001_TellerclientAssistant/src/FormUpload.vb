@@ -175,11 +175,13 @@ Public Class FormUpload
 
     '---#5000 Form closed
     Private Sub FormUpload_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' Only the queue-1 thread is aborted here; compression and queues two to five keep
-        ' running.
+        ' Compression and every queue are aborted, so none of them calls into the closed form.
         If Not ulpoadDrive Is Nothing Then
             ulpoadDrive.Abort()
         End If
+        For Each worker As Thread In New Thread() {compressdrive, ulpoadDrive1, uploaddrive3, uploaddrive4, uploaddrive5}
+            If Not worker Is Nothing Then worker.Abort()
+        Next
 
     End Sub
 
@@ -1069,10 +1071,9 @@ Public Class FormUpload
                 Dim fileInf As System.IO.FileInfo = New System.IO.FileInfo(showimagepath & "\" & imagenames(i))
                 Dim filepath As String = showimagepath & "\" & imagenames(i)
                 filesize = fileInf.Length
-                ' ".tif" and ".tiff" are compared as written, so only lower-case forms pass; the
-                ' other image extensions are lowered first. Files with the extensions in the
-                ' ElseIf go to otherforftp, and all other files are skipped.
-                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension = ".tif" Or fileInf.Extension = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
+                ' Image extensions match in any case. Files with the extensions in the ElseIf go
+                ' to otherforftp, and all other files are skipped.
+                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension.ToLower = ".tif" Or fileInf.Extension.ToLower = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
                     Dim codecs() As ImageCodecInfo = ImageCodecInfo.GetImageEncoders()
 
                     Dim ici As ImageCodecInfo = Nothing
@@ -1110,8 +1111,11 @@ Public Class FormUpload
                     Dim imagenames1 As String = imagenames(i).ToString
                     Dim fileExtn As String = System.IO.Path.GetExtension(imagenames(i))
                     Dim res As Integer
+                    Dim photoimage As Image = Nothing
+                    ' The outer Try, as for selected files, catches a failed fallback.
                     Try
-                        Dim photoimage As Image = Image.FromFile(Path.GetFullPath(showimagepath & "\" & imagenames(i)))
+                    Try
+                        photoimage = Image.FromFile(Path.GetFullPath(showimagepath & "\" & imagenames(i)))
                         res = CInt(photoimage.VerticalResolution)
                         If Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup")) Then
                             System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
@@ -1219,10 +1223,11 @@ Public Class FormUpload
                         bmp1.Dispose()
                         photoimage.Dispose()
                     Catch ex As Exception
+                        If Not photoimage Is Nothing Then photoimage.Dispose()
 
                         ' The fallback reads the whole file into memory and draws it into a new
-                        ' Bitmap, so the source file is not held open. A failure in here leaves
-                        ' compressed, because this catch has no Try of its own.
+                        ' Bitmap, so the source file is not held open. A failure in here shows a
+                        ' message and the loop moves on without queuing that file.
                         Dim sourceBmp As Bitmap = CType(Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(showimagepath & "\" & imagenames(i))), True), Bitmap)
                         Dim bmpSize As New Size(sourceBmp.Width, sourceBmp.Height)
                         Dim bm As New Bitmap(sourceBmp, bmpSize)
@@ -1314,6 +1319,9 @@ Public Class FormUpload
 
                         End If
                     End Try
+                    Catch ex As Exception
+                        MsgBox(ex.Message)
+                    End Try
 
                 ElseIf fileInf.Extension.ToLower = ".pdf" Or fileInf.Extension.ToLower = ".psd" Or fileInf.Extension.ToLower = ".doc" Or fileInf.Extension.ToLower = ".docx" Or fileInf.Extension.ToLower = ".xlsx" Or fileInf.Extension.ToLower = ".xls" Or fileInf.Extension.ToLower = ".cdr" Or fileInf.Extension.ToLower = ".dwg" Then
                     ' Only the send-all loop collects these; the selected-files loop adds nothing
@@ -1331,7 +1339,7 @@ Public Class FormUpload
                 ' Below loop using for to compress images 
                 Dim fileInf As System.IO.FileInfo = New System.IO.FileInfo(Configuration.orgselectedarr(idx))
                 filesize = fileInf.Length
-                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension = ".tif" Or fileInf.Extension = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
+                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension.ToLower = ".tif" Or fileInf.Extension.ToLower = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
                     Try
                         Dim codecs() As ImageCodecInfo = ImageCodecInfo.GetImageEncoders()
 
@@ -1368,8 +1376,9 @@ Public Class FormUpload
                         ep = New EncoderParameters()
                         ' compress high, medium, Low
                         Dim res As Integer
+                        Dim photoimage As Image = Nothing
                         Try
-                            Dim photoimage As Image = Image.FromFile(Path.GetFullPath(Configuration.orgselectedarr.Item(idx)))
+                            photoimage = Image.FromFile(Path.GetFullPath(Configuration.orgselectedarr.Item(idx)))
                             res = CInt(photoimage.VerticalResolution)
                             If Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduceup")) Then
                                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduceup")
@@ -1462,6 +1471,7 @@ Public Class FormUpload
                             End If
                             photoimage.Dispose()
                         Catch ex As Exception
+                            If Not photoimage Is Nothing Then photoimage.Dispose()
 
                             Dim sourceBmp As Bitmap = CType(Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(Configuration.orgselectedarr(idx))), True), Bitmap)
                             Dim bmpSize As New Size(sourceBmp.Width, sourceBmp.Height)
@@ -1702,19 +1712,21 @@ Public Class FormUpload
                 ' parameter, because the parameter hides the field.
                 sendFilewithoutip(actualfilename, actualfilepath, selectedfilescount, filesize)
 
-            ElseIf ex.Message.StartsWith("Value does not fall within the expected range") Then
+            ElseIf Not TypeOf ex Is ThreadAbortException Then
+                ' A stopped service ("Value does not fall within the expected range") or any
+                ' other failure, such as a closed socket, stops the sending.
                 MsgBox("Connection Failed........Please Try After sometime")
                 ulpoadDrive.Abort()
             End If
 
         End Try
     End Sub
-    Public Sub sendFileBytes(ByVal sendfilename As String, ByVal key As String)
+    Public Sub sendFileBytes(ByVal sendfilename As String, ByVal key As String, Optional ByVal retries As Integer = 0)
+        Dim i1 As FileStream = Nothing
         Try
             Dim fieold As FileInfo = New FileInfo(sendfilename)
             Dim shortName As String = fieold.Name
             filesize = fieold.Length.ToString
-            Dim i1 As FileStream
             i1 = fieold.OpenRead()                      '2380
             Dim bufferSize As Integer = 1023
             Dim buffer(bufferSize) As Byte
@@ -1780,15 +1792,17 @@ Public Class FormUpload
             End If
 
         Catch ex As Exception
+            If Not i1 Is Nothing Then i1.Close()
             ' Exceptions are told apart by message text, which follows the framework's display
             ' language.
-            If ex.Message.StartsWith("An I/O exception occurred.") Then
+            If ex.Message.StartsWith("An I/O exception occurred.") And retries < 3 Then
 
-                ' The retry repeats the whole call: the file is read again from byte zero and a
-                ' new "0" message is sent. Any exception text other than the two matched here ends
-                ' the send without a message.
-                sendFileBytes(sendfilename, key)
-            ElseIf ex.Message.StartsWith("Value does not fall within the expected range") Then
+                ' The retry repeats the whole call, up to three times: the file is read again from
+                ' byte zero and a new "0" message is sent.
+                sendFileBytes(sendfilename, key, retries + 1)
+            ElseIf Not TypeOf ex Is ThreadAbortException Then
+                ' A stopped service ("Value does not fall within the expected range") or any
+                ' other failure stops the sending with a message.
                 MsgBox("Connection Failed........Please Try After sometime")
                 ulpoadDrive.Abort()
             End If
@@ -1862,7 +1876,8 @@ Public Class FormUpload
         ' A new connection object is made for every file, on port 21, with publicIP passed for
         ' both host arguments. It is local, so queues that upload at the same time don't share one.
         Dim ff As New clsftp(publicIP, publicIP, userName, pwd, 21)
-        If ff.Login Then                                             ' checking the ftp login condition
+        Dim loggedin As Boolean = ff.Login
+        If loggedin Then                                             ' checking the ftp login condition
             ' Both branches change into the folder, so the result does not depend on whether
             ' creation succeeded.
             If (ff.CreateDirectory(clientusername)) Then                                  ' 
@@ -1916,6 +1931,8 @@ Public Class FormUpload
         ' thumbnail slot, whichever thread calls it.
         SetText1(System.Text.RegularExpressions.Regex.Replace(path, "_\d+comp(?=\.[^.]*$)", ""), 0)
 
+        ' Without a login there is no folder to upload into, so the file is marked and listed as failed.
+        If Not loggedin Then Throw New Exception("FTP login failed")
         ff.UploadFile1(name, bool1)                                   ' this part for the uploading the files
     End Sub                                                 '151
 #End Region
@@ -2181,7 +2198,7 @@ Public Class FormUpload
                 End If
 
 
-                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension = ".tif" Or fileInf.Extension = ".tiff" Then
+                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension.ToLower = ".tif" Or fileInf.Extension.ToLower = ".tiff" Then
                     If Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduce\" & foldername)) Then
                         System.IO.Directory.CreateDirectory(Application.StartupPath & "\Reduce\" & foldername)
                     End If
@@ -2245,7 +2262,12 @@ Public Class FormUpload
             threadrunning = 0
 
         Catch ex As Exception
-
+            ' A file that can't be cached ends the loading with a message; an abort for the next
+            ' folder ends it quietly.
+            If Not TypeOf ex Is ThreadAbortException Then
+                pnlvisible(False)
+                MsgBox(ex.Message)
+            End If
         End Try
 
     End Sub
@@ -2391,6 +2413,7 @@ Public Class FormUpload
         lblimgname.Text = lblimgname.Text & "Size : " & fileInf.Length & " bytes" & ControlChars.CrLf
         lblimgname.Text = lblimgname.Text & "Type : " & fileInf.Extension & ""
         Configuration.selectimg = Text
+        temfile.Dispose()
 
 
     End Sub
@@ -2431,9 +2454,13 @@ Public Class FormUpload
 
         Else
 
-            ' A loader still scanning the previous folder is aborted before the panel is cleared.
+            ' A loader still scanning the previous folder, or still building its thumbnails, is
+            ' aborted before the panel is cleared.
             If showprgphotostate = 1 Then
                 prgphotothread.Abort()
+            End If
+            If thumbcopystate = 1 Then
+                thumbcopy.Abort()
             End If
             Panelphoto.Controls.Clear()
             richother.Items.Clear()

@@ -291,7 +291,7 @@ Partial Class Retrievefoto
         '
         'SaveFileDialog1
         '
-        Me.SaveFileDialog1.Filter = "image  files(*.jpg,*.bmp,*.tiff,*.jpeg)|*.jpg ,*.bmp,*.tiff,*.jpeg"
+        Me.SaveFileDialog1.Filter = "image  files(*.jpg,*.bmp,*.tiff,*.jpeg)|*.jpg;*.bmp;*.tiff;*.jpeg"
         '
         'Retrievefoto
         '

@@ -78,6 +78,9 @@ Public Class Retrievefoto
                 ImageThumpNails(k).PictureName1 = ""
 
                 ImageThumpNails(k).Picture = orginal
+                ' Picture keeps its own copy, so the loaded bitmaps are released here.
+                orginal.Dispose()
+                tempfile.Dispose()
                 ImageThumpNails(k).PictureName1 = getactualimagename(images.Item(a))
                 ImageThumpNails(k).PictureName = images.Item(a)
 
@@ -435,8 +438,8 @@ Public Class Retrievefoto
 
             Dim shortname As String = System.IO.Path.GetFileName(imagefiles)
 
-            ' .bmp, .jpeg and .jpg match in any case; .tif and .tiff only in lower case.
-            If (files.Extension.ToLower = ".bmp" Or files.Extension.ToLower = ".jpeg" Or files.Extension.ToLower = ".jpg" Or files.Extension = ".tif") Or files.Extension = ".tiff" Then
+            ' .bmp, .jpeg, .jpg, .tif and .tiff match in any case.
+            If (files.Extension.ToLower = ".bmp" Or files.Extension.ToLower = ".jpeg" Or files.Extension.ToLower = ".jpg" Or files.Extension.ToLower = ".tif") Or files.Extension.ToLower = ".tiff" Then
 
                 ' CopyTo without overwrite throws when the name already exists in the copy folder,
                 ' so ClearCopyPath must run before this.
@@ -475,6 +478,9 @@ Public Class Retrievefoto
             ' First page only: 5 images show 0 to 4, 40 show 0 to 11.
             showimage(Imagenames, 0, Math.Min(11, Imagenames.Count - 1))
 
+        Else
+            ' No images: every slot is blanked, as the copies behind them are deleted.
+            showimage(Imagenames, 0, -1)
         End If
 
     End Sub
@@ -581,7 +587,12 @@ Public Class Retrievefoto
         Dim g As Graphics = Graphics.FromImage(temp)
         Dim e As New Rectangle(0, 0, CInt(org.Width / Ratio), CInt(org.Height / Ratio))
         g.DrawImage(org, e, 0, 0, org.Width, org.Height, GraphicsUnit.Pixel)
+        Dim previous As Image = uc.ImageBox.Image
         uc.ImageBox.Image = temp
+        If Not previous Is Nothing Then previous.Dispose()
+        g.Dispose()
+        org.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -635,7 +646,8 @@ Public Class Retrievefoto
 
         ImageThumpNails(0).TextBox1.Visible = False
 
-        StartNo = EndNo + 1
+        ' On the last page StartNo stays at that page's start.
+        If EndNo + 1 < Imagenames.Count Then StartNo = EndNo + 1
 
 
         If EndNo + 12 >= Imagenames.Count Then
@@ -646,7 +658,6 @@ Public Class Retrievefoto
 
         End If
 
-        ' On the last page StartNo becomes EndNo + 1, and this skips redrawing.
         If StartNo - 1 <> EndNo Then
 
             showimage(Imagenames, StartNo, EndNo)

@@ -23,7 +23,8 @@ Public Class TellerImageThumpnail
     Public WriteOnly Property Picture() As Image
         Set(ByVal value As Image)
 
-            ' set image
+            ' set image; the bitmap shown before is released once replaced
+            Dim previous As Image = ImageBox.Image
             If value Is Nothing Then
                 ImageBox.Image = Nothing
 
@@ -40,6 +41,8 @@ Public Class TellerImageThumpnail
 
                     g.DrawImage(value, rect, 0, 0, value.Width, value.Height, GraphicsUnit.Pixel)
                     ImageBox.Image = bmp
+                    g.Dispose()
+                    value.Dispose()
                 Else
                     ' Wide images are cut to 10% first, then fitted to the box keeping aspect
                     ' ratio. For example, 2000x1500 becomes 200x150; the ratio is max(200/117,
@@ -54,9 +57,12 @@ Public Class TellerImageThumpnail
                     g.DrawImage(value, rect, 0, 0, value.Width, value.Height, GraphicsUnit.Pixel)
 
                     ImageBox.Image = bmp
+                    g.Dispose()
+                    value.Dispose()
                 End If
 
             End If
+            If Not previous Is Nothing Then previous.Dispose()
 
         End Set
     End Property

@@ -60,7 +60,7 @@ Namespace Telrotix
             If IsCustomerByClientIdCompanyId(ClientId, CompanyId) Then
                 If Not BuddyDataset Is Nothing AndAlso BuddyDataset.Tables.Count > 0 Then
                     If BuddyDataset.Tables(0).Rows.Count > 0 Then
-                        Dim results_row As System.Data.DataRow() = BuddyDataset.Tables(0).Select("RoleId=2")
+                        Dim results_row As System.Data.DataRow() = BuddyDataset.Tables(0).Select("RoleId=2 AND CompanyName='" & CompanyId.Replace("'", "''") & "' AND LoginId<>'" & ClientId.Replace("'", "''") & "'")
                         If results_row.Length <= 0 Then
                             Return True
                         Else
@@ -84,13 +84,12 @@ Namespace Telrotix
 
             Dim results_row As System.Data.DataRow()   ' Get a DataRow
             Dim changed As Boolean = False
-            ' The incoming status is not read. Every row whose column 0 equals the client ID has
-            ' column 4 flipped between 1 and 0, so the local copy must already match the server
-            ' for the result to be right.
+            ' Every row whose column 0 equals the client ID gets column 4 set from the incoming
+            ' status: 1 online, 0 offline.
             For i As Integer = 0 To BuddyDataset.Tables(0).Rows.Count - 1
                 If BuddyDataset.Tables(0).Rows(i).Item(0) = ClientStatus.getClientID Then
                     BuddyDataset.Tables(0).Rows(i).BeginEdit()
-                    If BuddyDataset.Tables(0).Rows(i).Item(4) = 1 Then
+                    If Not ClientStatus.getStatus Then
                         BuddyDataset.Tables(0).Rows(i).Item(4) = 0
                     Else
                         BuddyDataset.Tables(0).Rows(i).Item(4) = 1
@@ -145,7 +144,7 @@ Namespace Telrotix
         Public Function isBuddyInSelectedCompaniesTree(ByVal slectedcompanyName As String, ByVal ClientStatus As ClientStatus) As Boolean
             Dim results_roww As System.Data.DataRow()
             ' True only when one row matches both the company name and the client ID.
-            results_roww = BuddyDataset.Tables(0).Select("CompanyName = '" & slectedcompanyName & "' AND " & "ClientId = '" & ClientStatus.getClientID & "' ")
+            results_roww = BuddyDataset.Tables(0).Select("CompanyName = '" & slectedcompanyName.Replace("'", "''") & "' AND " & "ClientId = '" & ClientStatus.getClientID & "' ")
             If results_roww.Length > 0 Then
                 Return True
             Else
@@ -160,7 +159,7 @@ Namespace Telrotix
             dv.Table = BuddyDataset.Tables(0)
             ' Leaves out the user's own login, so a company whose only match is this user gives no
             ' view.
-            dv.RowFilter = "CompanyName = '" & slectedcompanyName & "' AND" & " RoleId = '" & roleId & "' AND" & " LoginID <> '" & general.getSelfLoginID() & "'"
+            dv.RowFilter = "CompanyName = '" & slectedcompanyName.Replace("'", "''") & "' AND" & " RoleId = '" & roleId & "' AND" & " LoginID <> '" & general.getSelfLoginID().Replace("'", "''") & "'"
             dv.Sort = "LoginID"
             ' Returns Nothing instead of an empty view, so the tree builders can skip the heading.
             If dv.Count > 0 Then
@@ -239,14 +238,14 @@ Namespace Telrotix
 
         ''' <summary>
         ''' A customer is a row with this login, a CompanyName equal to the CompanyId argument, and
-        ''' RoleId 2. The result is False when there are no tables or no rows.
+        ''' RoleId 2. The result is False when there is no contact list, no tables or no rows.
         ''' </summary>
         Public Function IsCustomerByClientIdCompanyId(ByVal ClientId As String, ByVal CompanyId As String) As Boolean
             Dim results_row As System.Data.DataRow() = Nothing
             Dim isCustomer As Boolean
-            If BuddyDataset.Tables.Count > 0 Then
+            If Not BuddyDataset Is Nothing AndAlso BuddyDataset.Tables.Count > 0 Then
                 If BuddyDataset.Tables(0).Rows.Count > 0 Then
-                    results_row = BuddyDataset.Tables(0).Select("LoginId='" & ClientId.ToString + "' AND CompanyName='" & CompanyId.ToString & "' AND RoleId=2")
+                    results_row = BuddyDataset.Tables(0).Select("LoginId='" & ClientId.ToString.Replace("'", "''") + "' AND CompanyName='" & CompanyId.ToString.Replace("'", "''") & "' AND RoleId=2")
                     If results_row.Length > 0 Then
                         isCustomer = True
                     Else
@@ -267,9 +266,9 @@ Namespace Telrotix
         Public Function GetiscustomerByLoginId(ByVal LoginId As String) As String
             Dim returnstr As Object = -1
             Dim results_row As System.Data.DataRow() = Nothing
-            If BuddyDataset.Tables.Count > 0 Then
+            If Not BuddyDataset Is Nothing AndAlso BuddyDataset.Tables.Count > 0 Then
                 If BuddyDataset.Tables(0).Rows.Count > 0 Then
-                    results_row = BuddyDataset.Tables(0).Select("LoginId='" + LoginId.ToString + "' AND PrimaryCompany > 0")
+                    results_row = BuddyDataset.Tables(0).Select("LoginId='" + LoginId.ToString.Replace("'", "''") + "' AND PrimaryCompany > 0")
                     If results_row.Length > 0 Then
                         Return True
                     Else
@@ -289,11 +288,11 @@ Namespace Telrotix
 
             Dim results_row As System.Data.DataRow() = Nothing
             Try
-                ' Returns column 4 of the first match. Returns "" when nothing matches or when the
+                ' Returns column 1, the login, of the first match. Returns "" when nothing matches or when the
                 ' select throws.
                 results_row = BuddyDataset.Tables(0).Select("Clientid = " & clientId.ToString)
                 If results_row.Length > 0 Then
-                    Return results_row(0).Item(4).ToString
+                    Return results_row(0).Item(1).ToString
                 Else
                     Return ""
                 End If

@@ -13,27 +13,29 @@ Namespace Telrotix
 
             Dim rowNode As TreeNode
 
-            ' Only top-level nodes are visited. A node whose text equals loginname gets online
-            ' styling (blue, bold) or offline styling (grey, regular).
-            For Each rowNode In MainFormObj.trBuddies.Nodes
+            ' Member nodes sit one level below the role headings. A member whose text equals
+            ' loginname gets online styling (blue, bold) or offline styling (grey, regular).
+            For Each headingNode As TreeNode In MainFormObj.trBuddies.Nodes
+                For Each rowNode In headingNode.Nodes
 
-                If rowNode.Text = loginname Then
+                    If rowNode.Text = loginname Then
 
-                    If ClientStatus Then
+                        If ClientStatus Then
 
-                        rowNode.ForeColor = System.Drawing.Color.FromArgb(0, 0, 255)
-                        rowNode.NodeFont = New Font(MainFormObj.trBuddies.Font, FontStyle.Bold)
-                        ' This assignment replaces the one above, so the 11-pixel Arial font is
-                        ' the one kept. It matches the font used when the tree is built.
-                        rowNode.NodeFont = New Font("Arial", 11, FontStyle.Bold, GraphicsUnit.Pixel)
-                    Else
-                        rowNode.ForeColor = System.Drawing.Color.FromArgb(128, 128, 128)
-                        rowNode.NodeFont = New Font(MainFormObj.trBuddies.Font, FontStyle.Regular)
-                        rowNode.NodeFont = New Font("Arial", 11, FontStyle.Regular, GraphicsUnit.Pixel)
+                            rowNode.ForeColor = System.Drawing.Color.FromArgb(0, 0, 255)
+                            rowNode.NodeFont = New Font(MainFormObj.trBuddies.Font, FontStyle.Bold)
+                            ' This assignment replaces the one above, so the 11-pixel Arial font is
+                            ' the one kept. It matches the font used when the tree is built.
+                            rowNode.NodeFont = New Font("Arial", 11, FontStyle.Bold, GraphicsUnit.Pixel)
+                        Else
+                            rowNode.ForeColor = System.Drawing.Color.FromArgb(128, 128, 128)
+                            rowNode.NodeFont = New Font(MainFormObj.trBuddies.Font, FontStyle.Regular)
+                            rowNode.NodeFont = New Font("Arial", 11, FontStyle.Regular, GraphicsUnit.Pixel)
+                        End If
+
                     End If
 
-                End If
-
+                Next
             Next
 
         End Sub

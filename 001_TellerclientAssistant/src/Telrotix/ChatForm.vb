@@ -275,9 +275,9 @@ Public Class ChatForm
                 MsgBox("Service has been Stopped")
                 Me.Close()
                 frmMain.Logout()
+                txtMessageInput.Text = ""
             End If
-            ' The input is cleared on any error, whether or not it was the service-stop case.
-            txtMessageInput.Text = ""
+            ' On any other error the typed text stays in the box, to be sent again.
         End Try
     End Sub
 

@@ -194,6 +194,8 @@ Public Class ReceiverForm
             objBufferedStream.Flush()
         Catch ex As Exception
             MessageBox.Show("Error occured in ResponseFileTransfer()" & ex.ToString())
+            ' The callers log out on a stopped service and go no further when no reply was sent.
+            Throw
         End Try
     End Sub
 
@@ -239,6 +241,7 @@ Public Class ReceiverForm
             ' subfolders, then the file.
             FileStorePath = String.Concat(FileStorePath, "\", SenderId, "\", DateFolderName)
             Dim SenderDatePath As String = FileStorePath
+            Directory.CreateDirectory(SenderDatePath)
             For curraryIndex = 0 To Subdirarray.Length - 1
                 If Subdirarray(curraryIndex) <> "" Then
                     FileStorePath = FileStorePath & "\" & Subdirarray(curraryIndex)
@@ -319,7 +322,7 @@ Public Class ReceiverForm
                 fwriteStream.Close()
                 Dim fileinfo As New System.IO.FileInfo(receivefilename)
                 Dim filename1 As String = fileinfo.Name
-                If fileinfo.Extension.ToLower = ".bmp" Or fileinfo.Extension.ToLower = ".jpeg" Or fileinfo.Extension.ToLower = ".jpg" Or fileinfo.Extension = ".tif" Or fileinfo.Extension = ".tiff" Then
+                If fileinfo.Extension.ToLower = ".bmp" Or fileinfo.Extension.ToLower = ".jpeg" Or fileinfo.Extension.ToLower = ".jpg" Or fileinfo.Extension.ToLower = ".tif" Or fileinfo.Extension.ToLower = ".tiff" Then
                     Dim resolution As String
                     If filename1.Contains("_") Then
 
@@ -343,6 +346,8 @@ Public Class ReceiverForm
                         img.SetResolution(CSng(resolution), CSng(resolution))
 
                         img.Save(Path.GetFullPath(receivefilename), Imaging.ImageFormat.Jpeg)
+                        img.Dispose()
+                        ms.Dispose()
                     End If
 
                 End If
@@ -401,6 +406,8 @@ Public Class ReceiverForm
     Public Sub ManuallyAbortFileTransfer()
         Try
             If Not fwriteStream Is Nothing Then
+                ' Chunks still arriving are ignored, as after any abort.
+                FTAborted = True
                 fwriteStream.Close()
                 Dim lFileName As String = receivefilename
                 If File.Exists(lFileName) Then
