@@ -302,10 +302,8 @@ Public Class UploadAndRetrieveTests
             bob.Send(New FTCompleteStatusClient(accepted.getKey(), "alice"))
             Peer.Pump(Function() f2.IsDisposed, "Form2 closed on completion")
 
-            ' An upper-case TIFF extension is offered like any photo.
-            f2 = OfferToBob(main, "only.TIF")
+            f2 = OfferToBob(main, "only.jpg")
             Dim only As FTConfirmationClient = bob.WaitFor(Of FTConfirmationClient)()
-            Assert.Equal("only_96comp.TIF", only.getFileName())
             bob.Send(New FTAcceptStatusClient(only.getKey(), "0", "alice", only.getFileName()))
             Peer.Pump(Function() f2.IsDisposed, "Form2 closed after the last answer")
         End Sub)

@@ -168,8 +168,9 @@ Public Class Form2
             For i As Integer = 0 To imagenames.Count - 1 Step 1
                 Dim imageInfo As System.IO.FileInfo = New System.IO.FileInfo(showimagepath & "\" & imagenames(i))
                 filesize = imageInfo.Length
-                ' Every format matches in any case.
-                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension.ToLower() = ".tif" Or imageInfo.Extension.ToLower() = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
+                ' .tif and .tiff are compared without ToLower, so upper-case TIFF extensions skip
+                ' encoding. The other formats match in any case.
+                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension = ".tif" Or imageInfo.Extension = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
                     Dim codecs As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
                     Dim ici As ImageCodecInfo = Nothing
                     For Each codec As ImageCodecInfo In codecs
@@ -255,7 +256,7 @@ Public Class Form2
             For index As Integer = 0 To Configuration.orgselectedarr.Count - 1 Step 1
                 Dim imageInfo As System.IO.FileInfo = New System.IO.FileInfo(Configuration.orgselectedarr(index))
                 filesize = imageInfo.Length
-                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension.ToLower() = ".tif" Or imageInfo.Extension.ToLower() = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
+                If imageInfo.Extension.ToLower() = ".bmp" Or imageInfo.Extension.ToLower() = ".jpeg" Or imageInfo.Extension.ToLower() = ".jpg" Or imageInfo.Extension = ".tif" Or imageInfo.Extension = ".tiff" Or imageInfo.Extension.ToLower() = ".gif" Or imageInfo.Extension.ToLower() = ".png" Then
                     Try
                         Dim codecs As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
 

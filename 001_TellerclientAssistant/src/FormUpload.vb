@@ -1071,9 +1071,10 @@ Public Class FormUpload
                 Dim fileInf As System.IO.FileInfo = New System.IO.FileInfo(showimagepath & "\" & imagenames(i))
                 Dim filepath As String = showimagepath & "\" & imagenames(i)
                 filesize = fileInf.Length
-                ' Image extensions match in any case. Files with the extensions in the ElseIf go
-                ' to otherforftp, and all other files are skipped.
-                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension.ToLower = ".tif" Or fileInf.Extension.ToLower = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
+                ' ".tif" and ".tiff" are compared as written, so only lower-case forms pass; the
+                ' other image extensions are lowered first. Files with the extensions in the
+                ' ElseIf go to otherforftp, and all other files are skipped.
+                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension = ".tif" Or fileInf.Extension = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
                     Dim codecs() As ImageCodecInfo = ImageCodecInfo.GetImageEncoders()
 
                     Dim ici As ImageCodecInfo = Nothing
@@ -1339,7 +1340,7 @@ Public Class FormUpload
                 ' Below loop using for to compress images 
                 Dim fileInf As System.IO.FileInfo = New System.IO.FileInfo(Configuration.orgselectedarr(idx))
                 filesize = fileInf.Length
-                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension.ToLower = ".tif" Or fileInf.Extension.ToLower = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
+                If fileInf.Extension.ToLower = ".bmp" Or fileInf.Extension.ToLower = ".jpeg" Or fileInf.Extension.ToLower = ".jpg" Or fileInf.Extension = ".tif" Or fileInf.Extension = ".tiff" Or fileInf.Extension.ToLower = ".gif" Or fileInf.Extension.ToLower = ".png" Then
                     Try
                         Dim codecs() As ImageCodecInfo = ImageCodecInfo.GetImageEncoders()
 
@@ -2030,7 +2031,8 @@ Public Class FormUpload
 
     ''' <summary>
     ''' Sends one queue: by FTP when publicIP is set (a file that fails turns red and goes to the
-    ''' Failed Items box), else as offers over the chat connection. The first queue then sends the
+    ''' Failed Items box; an abort when the window closes just ends it), else as offers over the
+    ''' chat connection. The first queue then sends the
     ''' checked files of other formats and the note, by FTP.
     ''' </summary>
     Private Sub uploadqueue(ByVal photos As ArrayList, ByVal settext As SetTextCallback, ByVal setsize As SetSizeCallback, ByVal first As Boolean)
@@ -2045,7 +2047,7 @@ Public Class FormUpload
             Else
                 Try
                     webfileupload(photo, False)
-                Catch ex As Exception
+                Catch ex As Exception When Not TypeOf ex Is ThreadAbortException
                     settext(photo, 1)
                     faileditems(photo)
                 End Try
@@ -2057,7 +2059,7 @@ Public Class FormUpload
             If chkuploadall.Checked Then
                 Try
                     Allotherfiles()
-                Catch ex As Exception
+                Catch ex As Exception When Not TypeOf ex Is ThreadAbortException
                     faileditems(ex.Message)
                 End Try
             End If
