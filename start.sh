@@ -7,7 +7,7 @@ set -e
 cd "$(dirname "$0")"
 ROOT=$PWD
 NAME=${1:-client1}
-CLIENT_OUT=001_TellerclientAssistant/src/bin/Debug
+CLIENT_OUT=TellerclientAssistant/src/bin/Debug
 SERVER_OUT=stubs/TelrotixServer/bin/Debug
 
 # The value of an appSettings key in an App.config.
@@ -18,7 +18,7 @@ answers() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 # Build when an output is missing or a source changed since the last build here.
 mkdir -p run
 if [ ! -f "$CLIENT_OUT/Teller_clientAssistant.exe" ] || [ ! -f "$SERVER_OUT/TelrotixServer.exe" ] || [ ! -f run/.built ] ||
-   [ -n "$(find 001_TellerclientAssistant 002_ExplorerControls 003_TellerChatLibrarychatlibrary stubs Directory.Build.props \
+   [ -n "$(find TellerclientAssistant ExplorerControls TellerChatLibrary.chatlibrary stubs Directory.Build.props \
            -newer run/.built -type f -not -path '*/bin/*' -not -path '*/obj/*' | head -1)" ]; then
   dotnet build TellerclientAssistant.slnx
   touch run/.built
@@ -33,7 +33,7 @@ if ! answers "$CHAT_PORT"; then
 fi
 
 if ! answers 21; then
-  CONFIG=001_TellerclientAssistant/src/App.config
+  CONFIG=TellerclientAssistant/src/App.config
   echo "starting the FTP server on 127.0.0.1:21 (log: run/ftp.log)"
   nohup /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p 21 -u "$(setting $CONFIG FtpUser)" -P "$(setting $CONFIG FtpPassword)" \
         -d run/ftp -w >> run/ftp.log 2>&1 &
