@@ -7,7 +7,7 @@ Imports System.Drawing.Imaging
 
 ''' <summary>
 ''' Re-encodes the chosen images into Reduceup and sends them either by FTP or as chunked records
-''' over the chat socket. Uploads run on the ulpoadDrive thread.
+''' over the chat socket. Uploads run on the uploadDrive thread.
 ''' </summary>
 Public Class Form2
 
@@ -24,7 +24,7 @@ Public Class Form2
     Private domainname As String
     Private type1 As String
     Private optionid As String
-    Public ulpoadDrive As System.Threading.Thread
+    Public uploadDrive As System.Threading.Thread
     Public compressdrive As System.Threading.Thread
     Public publicIP As String
     Public userName As String
@@ -127,13 +127,13 @@ Public Class Form2
         ' Add any initialization after the InitializeComponent() call.
         AddHandler Button1.Click, AddressOf Button1_Click
     End Sub
-    Private Sub FormUpload_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub Form2_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' Aborting in the middle of a file stops the stream before that file's type "2" record.
-        If ulpoadDrive IsNot Nothing Then
-            ulpoadDrive.Abort()
+        If uploadDrive IsNot Nothing Then
+            uploadDrive.Abort()
         End If
     End Sub
-    Private Sub FormUpload_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Configuration.processstart = False
 
         If (Not (System.IO.Directory.Exists(Application.StartupPath & "\Reduce"))) Then
@@ -339,9 +339,9 @@ Public Class Form2
         End If
         ' The upload thread starts only after every file has been encoded, even when photosforftp
         ' is empty.
-        ulpoadDrive = New Thread(AddressOf uploadpart)
+        uploadDrive = New Thread(AddressOf uploadpart)
         threadflg = True
-        ulpoadDrive.Start()
+        uploadDrive.Start()
     End Sub
     Private Sub sendFilewithoutip(ByVal filename As String, ByVal filepath As String, ByVal filecount As Integer, ByVal filesize As String)
         Try
@@ -369,23 +369,23 @@ Public Class Form2
                 ' A stopped service ("Value does not fall within the expected range") or any
                 ' other failure, such as a closed socket, stops the sending.
                 MsgBox("Connection Failed........Please Try After sometime")
-                ulpoadDrive.Abort()
+                uploadDrive.Abort()
             End If
         End Try
     End Sub
     Public Sub sendFileBytes(ByVal sendfilename As String, ByVal key As String, Optional ByVal retries As Integer = 0)
         Dim fs As FileStream = Nothing
         Try
-            Dim ff As System.IO.FileInfo
+            Dim fileInf As System.IO.FileInfo
             Dim cf1, cf2, cf3, cf4 As CustomFile
             Dim sentFileName As String
             Dim bf As BinaryFormatter
             Dim bs As BufferedStream
             Dim bytesToSend As Integer
-            ff = New System.IO.FileInfo(sendfilename)
-            sentFileName = ff.Name
-            filesize = ff.Length.ToString()
-            fs = ff.OpenRead()
+            fileInf = New System.IO.FileInfo(sendfilename)
+            sentFileName = fileInf.Name
+            filesize = fileInf.Length.ToString()
+            fs = fileInf.OpenRead()
             bytesToSend = 1023
             ' An upper bound of 1023 gives a 1024-element array in VB.
             Dim instructionBuffer(bytesToSend) As Byte
@@ -448,14 +448,14 @@ Public Class Form2
                 MsgBox("Connection Failed........Please Try After sometime")
 
 
-                ulpoadDrive.Abort()
+                uploadDrive.Abort()
             End If
         End Try
     End Sub
 
     Public Sub checkFTCompleteStatus()
         ' Invoke waits until the UI thread has closed the form. Closing raises FormClosed, which
-        ' aborts ulpoadDrive.
+        ' aborts uploadDrive.
         If Me.InvokeRequired = True Then
             Dim mydele As delcloseform
             mydele = AddressOf checkFTCompleteStatus

@@ -41,9 +41,9 @@ Public Class FormUpload
     Private domainname As String
     Private type1 As String
     Private optionid As String
-    Public ulpoadDrive As Thread
+    Public uploadDrive As Thread
     Public compressdrive As Thread
-    Public ulpoadDrive1 As Thread
+    Public uploaddrive2 As Thread
     Public uploaddrive3 As Thread
     Public uploaddrive4 As Thread
     Public uploaddrive5 As Thread
@@ -176,10 +176,10 @@ Public Class FormUpload
     '---#5000 Form closed
     Private Sub FormUpload_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Compression and every queue are aborted, so none of them calls into the closed form.
-        If Not ulpoadDrive Is Nothing Then
-            ulpoadDrive.Abort()
+        If Not uploadDrive Is Nothing Then
+            uploadDrive.Abort()
         End If
-        For Each worker As Thread In New Thread() {compressdrive, ulpoadDrive1, uploaddrive3, uploaddrive4, uploaddrive5}
+        For Each worker As Thread In New Thread() {compressdrive, uploaddrive2, uploaddrive3, uploaddrive4, uploaddrive5}
             If Not worker Is Nothing Then worker.Abort()
         Next
 
@@ -1588,13 +1588,13 @@ Public Class FormUpload
         runningqueues = 1 + If(photosforftp1.Count > 0 Or otherforftp.Count > 0, 1, 0) + If(photosforftp2.Count > 0, 1, 0) + If(photosforftp3.Count > 0, 1, 0) + If(photosforftp4.Count > 0, 1, 0) + If(photosforftp5.Count > 0, 1, 0)
         ' Queue 1's thread also starts when only non-image files are pending.
         If photosforftp1.Count > 0 Or otherforftp.Count > 0 Then
-            ulpoadDrive = New Thread(AddressOf uploadpart_one)
-            ulpoadDrive.Start()
+            uploadDrive = New Thread(AddressOf uploadpart_one)
+            uploadDrive.Start()
         End If
 
         If photosforftp2.Count > 0 Then                     '355                                  ' If Photos are there      '365
-            ulpoadDrive1 = New Thread(AddressOf uploadpart_two)
-            ulpoadDrive1.Start()
+            uploaddrive2 = New Thread(AddressOf uploadpart_two)
+            uploaddrive2.Start()
         End If
 
 
@@ -1697,11 +1697,11 @@ Public Class FormUpload
             ' The client id is the sender id and the random number joined as text, not added.
             Dim clientid As String = senderid + groupchatid
 
-            Dim ftpfilename1 As TellerChatLibrary.chatlibrary.FTConfirmationClient = New TellerChatLibrary.chatlibrary.FTConfirmationClient(clientid, "0", filename, filepath, receiverId, upfolder, filecount, filesize)
+            Dim ftconf As TellerChatLibrary.chatlibrary.FTConfirmationClient = New TellerChatLibrary.chatlibrary.FTConfirmationClient(clientid, "0", filename, filepath, receiverId, upfolder, filecount, filesize)
             Dim bf As System.Runtime.Serialization.Formatters.Binary.BinaryFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            Dim str As New System.IO.BufferedStream(New Org.Mentalis.Security.Ssl.SecureNetworkStream(Telrotix.general.getSocket))
-            bf.Serialize(str, ftpfilename1)
-            str.Flush()
+            Dim bs As New System.IO.BufferedStream(New Org.Mentalis.Security.Ssl.SecureNetworkStream(Telrotix.general.getSocket))
+            bf.Serialize(bs, ftconf)
+            bs.Flush()
             ' The calling thread waits three seconds after each confirmation object before
             ' returning.
             Thread.Sleep(3000)
@@ -1717,18 +1717,18 @@ Public Class FormUpload
                 ' A stopped service ("Value does not fall within the expected range") or any
                 ' other failure, such as a closed socket, stops the sending.
                 MsgBox("Connection Failed........Please Try After sometime")
-                ulpoadDrive.Abort()
+                uploadDrive.Abort()
             End If
 
         End Try
     End Sub
     Public Sub sendFileBytes(ByVal sendfilename As String, ByVal key As String, Optional ByVal retries As Integer = 0)
-        Dim i1 As FileStream = Nothing
+        Dim fs As FileStream = Nothing
         Try
-            Dim fieold As FileInfo = New FileInfo(sendfilename)
-            Dim shortName As String = fieold.Name
-            filesize = fieold.Length.ToString
-            i1 = fieold.OpenRead()                      '2380
+            Dim fileInf As FileInfo = New FileInfo(sendfilename)
+            Dim shortName As String = fileInf.Name
+            filesize = fileInf.Length.ToString
+            fs = fileInf.OpenRead()                      '2380
             Dim bufferSize As Integer = 1023
             Dim buffer(bufferSize) As Byte
 
@@ -1740,15 +1740,15 @@ Public Class FormUpload
             ' set, and the flag is cleared after use so it goes out once.
             customFile1 = New TellerChatLibrary.chatlibrary.CustomFile(key, "0", Nothing, receiverId)
             Dim bf As System.Runtime.Serialization.Formatters.Binary.BinaryFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            Dim str As New System.IO.BufferedStream(New Org.Mentalis.Security.Ssl.SecureNetworkStream(Telrotix.general.getSocket))
-            bf.Serialize(str, customFile1)
+            Dim bs As New System.IO.BufferedStream(New Org.Mentalis.Security.Ssl.SecureNetworkStream(Telrotix.general.getSocket))
+            bf.Serialize(bs, customFile1)
             SendByteCount = 0
             Dim buffer1() As Byte
 
             ' Each read asks for buffer.Length - 1 = 1023 bytes into a 1024-slot array (a VB bound
             ' of 1023 gives 1024 elements), so k is at most 1023 and every chunk is trimmed to
             ' exactly k bytes. A 2500-byte file goes out as chunks of 1023, 1023 and 454 bytes.
-            Dim k As Integer = i1.Read(buffer, 0, buffer.Length - 1)   '2388
+            Dim k As Integer = fs.Read(buffer, 0, buffer.Length - 1)   '2388
 
             Do While k > 0                             '2389
 
@@ -1765,35 +1765,35 @@ Public Class FormUpload
                     customFile1 = New TellerChatLibrary.chatlibrary.CustomFile(key, "1", buffer, receiverId)
                 End If
 
-                bf.Serialize(str, customFile1)
+                bf.Serialize(bs, customFile1)
                 ' The 30 ms pause after every chunk caps a send at about 1023 bytes per 30 ms,
                 ' roughly 34 KB per second, whatever the link speed.
                 Thread.Sleep(30)
-                k = i1.Read(buffer, 0, buffer.Length - 1)
+                k = fs.Read(buffer, 0, buffer.Length - 1)
 
             Loop
             ' The closing "2" message goes out even for an empty file, right after the "0"
             ' message.
             customFile2 = New TellerChatLibrary.chatlibrary.CustomFile(key, "2", Nothing, receiverId)
-            bf.Serialize(str, customFile2)
+            bf.Serialize(bs, customFile2)
             setFileTransferStarted(False)
-            str.Flush()                                    '2417
+            bs.Flush()                                    '2417
 
-            i1.Close()
+            fs.Close()
             ' sendcompletefilesflg belongs to the form, not the call, so whichever send finishes
             ' next consumes it.
             If sendcompletefilesflg Then
 
                 Dim customFile3 As TellerChatLibrary.chatlibrary.CustomFile
                 customFile3 = New TellerChatLibrary.chatlibrary.CustomFile(key, "4", Nothing, receiverId)
-                bf.Serialize(str, customFile3)
-                str.Flush()
+                bf.Serialize(bs, customFile3)
+                bs.Flush()
                 sendcompletefilesflg = False
 
             End If
 
         Catch ex As Exception
-            If Not i1 Is Nothing Then i1.Close()
+            If Not fs Is Nothing Then fs.Close()
             ' Exceptions are told apart by message text, which follows the framework's display
             ' language.
             If ex.Message.StartsWith("An I/O exception occurred.") And retries < 3 Then
@@ -1805,7 +1805,7 @@ Public Class FormUpload
                 ' A stopped service ("Value does not fall within the expected range") or any
                 ' other failure stops the sending with a message.
                 MsgBox("Connection Failed........Please Try After sometime")
-                ulpoadDrive.Abort()
+                uploadDrive.Abort()
             End If
 
         End Try
@@ -1975,9 +1975,9 @@ Public Class FormUpload
     End Sub
     Private Sub ButClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                                                             Handles ButClose.Click
-        ' ulpoadDrive is Nothing when queue 1 got no files, so it is checked as well as threadflg.
-        If threadflg AndAlso ulpoadDrive IsNot Nothing Then
-            ulpoadDrive.Abort()
+        ' uploadDrive is Nothing when queue 1 got no files, so it is checked as well as threadflg.
+        If threadflg AndAlso uploadDrive IsNot Nothing Then
+            uploadDrive.Abort()
         End If
         Me.Close()                                                                         '8800
 
@@ -2526,10 +2526,10 @@ Public Class FormUpload
         ' using application setting to get the quality used for high compression
 
         Dim settings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader()
-        Dim setpath As Object    ' it is like string value
-        setpath = settings.GetValue("radh", GetType(System.String))
+        Dim quality As Object    ' it is like string value
+        quality = settings.GetValue("radh", GetType(System.String))
         ' A missing key or a non-numeric value throws here.
-        Configuration.ratiovalue = CInt(setpath.ToString)
+        Configuration.ratiovalue = CInt(quality.ToString)
 
 
     End Sub
@@ -2538,18 +2538,18 @@ Public Class FormUpload
         ' using application setting to get the quality used for medium compression
 
         Dim settings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader()
-        Dim setpath As Object    ' it is like string value
-        setpath = settings.GetValue("radm", GetType(System.String))
-        Configuration.ratiovalue = CInt(setpath.ToString)
+        Dim quality As Object    ' it is like string value
+        quality = settings.GetValue("radm", GetType(System.String))
+        Configuration.ratiovalue = CInt(quality.ToString)
 
     End Sub
 
     Private Sub rbL_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbL.CheckedChanged
         ' using application setting to get the quality used for low compression
         Dim settings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader()
-        Dim setpath As Object    ' it is like string value
-        setpath = settings.GetValue("radl", GetType(System.String))
-        Configuration.ratiovalue = CInt(setpath.ToString)
+        Dim quality As Object    ' it is like string value
+        quality = settings.GetValue("radl", GetType(System.String))
+        Configuration.ratiovalue = CInt(quality.ToString)
 
     End Sub
 

@@ -141,11 +141,11 @@ Namespace Telrotix
         End Function
 
         ' Call this function when a buddy joined in a company and we need to display in tree
-        Public Function isBuddyInSelectedCompaniesTree(ByVal slectedcompanyName As String, ByVal ClientStatus As ClientStatus) As Boolean
-            Dim results_roww As System.Data.DataRow()
+        Public Function isBuddyInSelectedCompaniesTree(ByVal selectedCompanyName As String, ByVal ClientStatus As ClientStatus) As Boolean
+            Dim results_row As System.Data.DataRow()
             ' True only when one row matches both the company name and the client ID.
-            results_roww = BuddyDataset.Tables(0).Select("CompanyName = '" & slectedcompanyName.Replace("'", "''") & "' AND " & "ClientId = '" & ClientStatus.getClientID & "' ")
-            If results_roww.Length > 0 Then
+            results_row = BuddyDataset.Tables(0).Select("CompanyName = '" & selectedCompanyName.Replace("'", "''") & "' AND " & "ClientId = '" & ClientStatus.getClientID & "' ")
+            If results_row.Length > 0 Then
                 Return True
             Else
                 Return False
@@ -153,13 +153,13 @@ Namespace Telrotix
         End Function
 
         ' Call this function when yoyu need to get list of buddies in a tree node
-        Public Function getBuddiesDataViewWithRespectToRole(ByVal slectedcompanyName As String, ByVal roleId As String) As System.Data.DataView
+        Public Function getBuddiesDataViewWithRespectToRole(ByVal selectedCompanyName As String, ByVal roleId As String) As System.Data.DataView
 
             Dim dv As New DataView
             dv.Table = BuddyDataset.Tables(0)
             ' Leaves out the user's own login, so a company whose only match is this user gives no
             ' view.
-            dv.RowFilter = "CompanyName = '" & slectedcompanyName.Replace("'", "''") & "' AND" & " RoleId = '" & roleId & "' AND" & " LoginID <> '" & general.getSelfLoginID().Replace("'", "''") & "'"
+            dv.RowFilter = "CompanyName = '" & selectedCompanyName.Replace("'", "''") & "' AND" & " RoleId = '" & roleId & "' AND" & " LoginID <> '" & general.getSelfLoginID().Replace("'", "''") & "'"
             dv.Sort = "LoginID"
             ' Returns Nothing instead of an empty view, so the tree builders can skip the heading.
             If dv.Count > 0 Then

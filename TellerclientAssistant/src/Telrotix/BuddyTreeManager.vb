@@ -122,16 +122,16 @@ Namespace Telrotix
 
             If companyBuddies Is Nothing Then Exit Sub
 
-            Dim customersNode As TreeNode = MainFormObj.trBuddies.Nodes.Add("Technical Support")
-            customersNode.Tag = "-300"
-            customersNode.NodeFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Pixel)
-            customersNode.ForeColor = System.Drawing.Color.FromArgb(4, 4, 144)
+            Dim headingNode As TreeNode = MainFormObj.trBuddies.Nodes.Add("Technical Support")
+            headingNode.Tag = "-300"
+            headingNode.NodeFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Pixel)
+            headingNode.ForeColor = System.Drawing.Color.FromArgb(4, 4, 144)
             Dim treeNodeObj As TreeNode
             For Each rowView As DataRowView In companyBuddies
 
                 Dim loginId = rowView("LoginId")
                 Dim clientId = rowView("ClientId")
-                treeNodeObj = customersNode.Nodes.Add(loginId)
+                treeNodeObj = headingNode.Nodes.Add(loginId)
                 If rowView("Estado") = 1 Then
 
                     treeNodeObj.ForeColor = System.Drawing.Color.FromArgb(0, 0, 255)
@@ -152,17 +152,17 @@ Namespace Telrotix
 
             If companyBuddies Is Nothing Then Exit Sub
 
-            Dim customersNode As TreeNode = MainFormObj.trBuddies.Nodes.Add("Billing Support")
-            customersNode.Tag = "-400"
-            customersNode.NodeFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Pixel)
-            customersNode.ForeColor = System.Drawing.Color.FromArgb(4, 4, 144)
+            Dim headingNode As TreeNode = MainFormObj.trBuddies.Nodes.Add("Billing Support")
+            headingNode.Tag = "-400"
+            headingNode.NodeFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Pixel)
+            headingNode.ForeColor = System.Drawing.Color.FromArgb(4, 4, 144)
 
             Dim treeNodeObj As TreeNode
             For Each rowView As DataRowView In companyBuddies
 
                 Dim loginId = rowView("LoginId")
                 Dim clientId = rowView("ClientId")
-                treeNodeObj = customersNode.Nodes.Add(loginId)
+                treeNodeObj = headingNode.Nodes.Add(loginId)
                 If rowView("Estado") = 1 Then
 
                     treeNodeObj.ForeColor = System.Drawing.Color.FromArgb(0, 0, 255)
@@ -184,17 +184,17 @@ Namespace Telrotix
 
             If companyBuddies Is Nothing Then Exit Sub
 
-            Dim customersNode As TreeNode = MainFormObj.trBuddies.Nodes.Add("Comercial Support")
-            customersNode.Tag = "-500"
-            customersNode.NodeFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Pixel)
-            customersNode.ForeColor = System.Drawing.Color.FromArgb(4, 4, 144)
+            Dim headingNode As TreeNode = MainFormObj.trBuddies.Nodes.Add("Comercial Support")
+            headingNode.Tag = "-500"
+            headingNode.NodeFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Pixel)
+            headingNode.ForeColor = System.Drawing.Color.FromArgb(4, 4, 144)
 
             Dim treeNodeObj As TreeNode
             For Each rowView As DataRowView In companyBuddies
 
                 Dim loginId = rowView("LoginId")
                 Dim clientId = rowView("ClientId")
-                treeNodeObj = customersNode.Nodes.Add(loginId)
+                treeNodeObj = headingNode.Nodes.Add(loginId)
                 If rowView("Estado") = 1 Then
 
                     treeNodeObj.ForeColor = System.Drawing.Color.FromArgb(0, 0, 255)

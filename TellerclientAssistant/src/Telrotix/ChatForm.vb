@@ -289,15 +289,15 @@ Public Class ChatForm
     ''' <param name="fromSelf">true if the message sent by self and false if the message send by other </param>
     Public Sub AppendMessage(ByVal sender As String, ByVal msgText As String, ByVal fromSelf As Boolean)
 
-        Dim timoStr As String = Now.ToShortTimeString()
+        Dim timeStr As String = Now.ToShortTimeString()
         txtMessageOutput.AppendText(sender + " ")
-        Dim timoStr2 As String = "(" & timoStr & "):"
-        txtMessageOutput.AppendText(timoStr2)
+        Dim timeStr2 As String = "(" & timeStr & "):"
+        txtMessageOutput.AppendText(timeStr2)
 
         ' This selects the sender, the space and the "(time):" part just appended. For "Bob" at
         ' "10:45 AM" the piece is "Bob (10:45 AM):", 15 characters, so the start is Text.Length -
         ' 15.
-        txtMessageOutput.SelectionStart = txtMessageOutput.Text.Length - (sender.Length + timoStr2.Length + 1)
+        txtMessageOutput.SelectionStart = txtMessageOutput.Text.Length - (sender.Length + timeStr2.Length + 1)
         ' The fixed 12 is the space plus the 11-character "(10:45 AM):". It matches the start
         ' calculation only when the short time string is 8 characters long.
         txtMessageOutput.SelectionLength = sender.Length + 12
@@ -553,7 +553,7 @@ Public Class ChatForm
     ''' <summary>
     ''' flashing the client window when the user receives new message
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlinkWindowTimer.Tick
+    Private Sub BlinkWindowTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlinkWindowTimer.Tick
         ' This flashes the taskbar entry once per tick, every 2000 ms, while the window is not
         ' active.
         Dim x As Integer = API.FlashWindow(Me.Handle.ToInt32, 1)
