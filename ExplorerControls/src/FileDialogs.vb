@@ -302,8 +302,7 @@ Public Class OpenFileDialog
     Public Sub SaveState(ByVal xmlFile As String)
         ' Builds the state through the DataSet overload, so XML and DataSet saves always carry
         ' the same content.
-        Dim b As DataSet = SaveState()
-        b.WriteXml(xmlFile)
+        SaveState().WriteXml(xmlFile)
     End Sub
 
     Public Function SaveState() As DataSet
@@ -590,8 +589,7 @@ Public Class SaveFileDialog
     ''' Written through the DataSet overload, as in the open dialog.
     ''' </summary>
     Public Sub SaveState(ByVal xmlFile As String)
-        Dim b As DataSet = SaveState()
-        b.WriteXml(xmlFile)
+        SaveState().WriteXml(xmlFile)
     End Sub
 
     Public Function SaveState() As DataSet

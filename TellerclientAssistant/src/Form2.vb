@@ -378,12 +378,10 @@ Public Class Form2
         Try
             Dim fileInf As System.IO.FileInfo
             Dim cf1, cf2, cf3, cf4 As CustomFile
-            Dim sentFileName As String
             Dim bf As BinaryFormatter
             Dim bs As BufferedStream
             Dim bytesToSend As Integer
             fileInf = New System.IO.FileInfo(sendfilename)
-            sentFileName = fileInf.Name
             filesize = fileInf.Length.ToString()
             fs = fileInf.OpenRead()
             bytesToSend = 1023
@@ -457,9 +455,7 @@ Public Class Form2
         ' Invoke waits until the UI thread has closed the form. Closing raises FormClosed, which
         ' aborts uploadDrive.
         If Me.InvokeRequired = True Then
-            Dim mydele As delcloseform
-            mydele = AddressOf checkFTCompleteStatus
-            Me.Invoke(mydele)
+            Me.Invoke(New delcloseform(AddressOf checkFTCompleteStatus))
         Else
 
             Me.Close()

@@ -1726,7 +1726,6 @@ Public Class FormUpload
         Dim fs As FileStream = Nothing
         Try
             Dim fileInf As FileInfo = New FileInfo(sendfilename)
-            Dim shortName As String = fileInf.Name
             filesize = fileInf.Length.ToString
             fs = fileInf.OpenRead()                      '2380
             Dim bufferSize As Integer = 1023

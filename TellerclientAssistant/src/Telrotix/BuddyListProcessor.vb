@@ -245,7 +245,7 @@ Namespace Telrotix
             Dim isCustomer As Boolean
             If Not BuddyDataset Is Nothing AndAlso BuddyDataset.Tables.Count > 0 Then
                 If BuddyDataset.Tables(0).Rows.Count > 0 Then
-                    results_row = BuddyDataset.Tables(0).Select("LoginId='" & ClientId.ToString.Replace("'", "''") + "' AND CompanyName='" & CompanyId.ToString.Replace("'", "''") & "' AND RoleId=2")
+                    results_row = BuddyDataset.Tables(0).Select("LoginId='" & ClientId.Replace("'", "''") + "' AND CompanyName='" & CompanyId.Replace("'", "''") & "' AND RoleId=2")
                     If results_row.Length > 0 Then
                         isCustomer = True
                     Else
@@ -268,7 +268,7 @@ Namespace Telrotix
             Dim results_row As System.Data.DataRow() = Nothing
             If Not BuddyDataset Is Nothing AndAlso BuddyDataset.Tables.Count > 0 Then
                 If BuddyDataset.Tables(0).Rows.Count > 0 Then
-                    results_row = BuddyDataset.Tables(0).Select("LoginId='" + LoginId.ToString.Replace("'", "''") + "' AND PrimaryCompany > 0")
+                    results_row = BuddyDataset.Tables(0).Select("LoginId='" + LoginId.Replace("'", "''") + "' AND PrimaryCompany > 0")
                     If results_row.Length > 0 Then
                         Return True
                     Else

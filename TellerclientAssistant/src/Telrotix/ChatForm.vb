@@ -348,7 +348,7 @@ Public Class ChatForm
         If (audioAlertDisabled And chkEnableAlarm.Checked) Then
             PlayAlertInNewThread()
         End If
-        AppendMessage(CStr(msgObject.getSenderID), CStr(msgObject.getMessage), fromSelf)
+        AppendMessage(msgObject.getSenderID, msgObject.getMessage, fromSelf)
 
 
         ' An incoming message blinks the window unless it is already the focused chat window.
@@ -494,8 +494,7 @@ Public Class ChatForm
         ' action a button runs.
         Select Case e.Button.ImageIndex
             Case 0  ' File Transfer
-                Dim res As Boolean = False
-                res = sendFileTransferRequest(getSenderID, frmMain)
+                sendFileTransferRequest(getSenderID, frmMain)
             Case 1  ' Audio
             Case 2  ' Video
             Case 4  ' Remote Desktop
@@ -556,7 +555,7 @@ Public Class ChatForm
     Private Sub BlinkWindowTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlinkWindowTimer.Tick
         ' This flashes the taskbar entry once per tick, every 2000 ms, while the window is not
         ' active.
-        Dim x As Integer = API.FlashWindow(Me.Handle.ToInt32, 1)
+        API.FlashWindow(Me.Handle.ToInt32, 1)
 
     End Sub
 

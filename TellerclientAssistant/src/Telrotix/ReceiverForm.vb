@@ -223,7 +223,7 @@ Public Class ReceiverForm
             ProgressBarCount = 0
             Dim DateFolderName As String
             ' The month abbreviation follows the current culture.
-            DateFolderName = Format(Now, "dd-MMM-yy").ToString
+            DateFolderName = Format(Now, "dd-MMM-yy")
             Dim FileStorePath As String = general.GetDownloadPath()
             Dim Rootpath As New IO.DirectoryInfo(FileStorePath)
             Dim Subdirarray() As String
@@ -336,7 +336,7 @@ Public Class ReceiverForm
                         If IsNumeric(sp2(0)) Then
                             resolution = sp2(0)
                         Else
-                            resolution = CStr(250)
+                            resolution = "250"
                         End If
                         ' The bytes are read into memory so the bitmap does not hold the file open
                         ' while Save overwrites the same path.
@@ -409,9 +409,8 @@ Public Class ReceiverForm
                 ' Chunks still arriving are ignored, as after any abort.
                 FTAborted = True
                 fwriteStream.Close()
-                Dim lFileName As String = receivefilename
-                If File.Exists(lFileName) Then
-                    File.Delete(lFileName)
+                If File.Exists(receivefilename) Then
+                    File.Delete(receivefilename)
 
                 End If
             End If
@@ -470,10 +469,8 @@ Public Class ReceiverForm
     Private Sub BtnOpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
 
-            Dim folderpath1 As String
-            folderpath1 = folderpath
             ' The path is quoted so folders with spaces open correctly.
-            Dim retValue As Integer = Shell("explorer.exe """ & folderpath1 & """", AppWinStyle.NormalFocus)
+            Shell("explorer.exe """ & folderpath & """", AppWinStyle.NormalFocus)
         Catch ex As Exception
             MessageBox.Show("Exception thrown in method BtnOpenFolderClick()" & ex.ToString())
         End Try
