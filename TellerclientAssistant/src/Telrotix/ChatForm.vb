@@ -356,7 +356,7 @@ Public Class ChatForm
     End Sub
 
     Public Sub RestoreAndActivateForm_Focus()
-        Call API.ShowWindow(Me.Handle, 4)
+        Call API.ShowWindow(Me.Handle, API.SW_SHOWNOACTIVATE)
         PictureBox1.Visible = True
         PictureBox2.Visible = False
         chkEnableAlarm.Visible = False
